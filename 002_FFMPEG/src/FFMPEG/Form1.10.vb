@@ -12,7 +12,6 @@ Imports DevComponents.DotNetBar.Controls
 Namespace FFMPEG
 Partial Public Class Form1
     Inherits DevComponents.DotNetBar.Office2007Form
-    Public Declare Function s Lib "winmm.dll" Alias "mciSendStringA" (ByVal ab As String, ByVal ass As String, ByVal sz As Integer, ByVal aas As Integer) As Integer
     Private Sub DV_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles DV.DoWork
         ' Cross-thread checks are switched off so this worker can read and update form controls
         ' directly.

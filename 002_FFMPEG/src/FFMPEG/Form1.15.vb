@@ -9,7 +9,6 @@ Namespace FFMPEG
 Partial Public Class Form1
     Inherits DevComponents.DotNetBar.Office2007Form
 
-    Public Declare Ansi Function s Lib "winmm.dll" Alias "mciSendStringA" (ByRef lpstrCommand As String, ByRef lpstrReturnString As String, ByVal uReturnLength As Integer, ByVal hwndCallback As Integer) As Integer
 
     '********************************Traitement audio - implémentation fichier wav, loudness, peaks********************************'
 

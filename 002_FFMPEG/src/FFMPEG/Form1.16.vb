@@ -14,7 +14,6 @@ Imports System.Net.Mail
 Namespace FFMPEG
 Partial Public Class Form1
 
-    Declare Function s Lib "winmm.dll" Alias "mciSendStringA" (ByVal ab As String, ByVal ass As String, ByVal ss As Int32, ByVal aas As Int32) As Int32
     Private sub jpeg_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles jpeg.DoWork
         ' This lets the worker thread read and update form controls without the cross-thread
         ' InvalidOperationException.

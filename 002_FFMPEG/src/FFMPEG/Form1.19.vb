@@ -6,7 +6,6 @@ Namespace FFMPEG
 Partial Public Class Form1
     Inherits DevComponents.DotNetBar.Office2007Form
 
-    Public Declare Function s Lib "winmm.dll" Alias "mciSendStringA" (ByVal ab As String, ByVal ass As String, ByVal ss As Integer, ByVal aas As Integer) As Integer
 
 
 #Region "UNZIP"

@@ -5,7 +5,6 @@ Namespace FFMPEG
 Partial Public Class Form1
     Inherits DevComponents.DotNetBar.Office2007Form
 
-    Private Declare Function GetLastInputInfo Lib "User32.dll" (ByRef lastInput As LASTINPUTINFO) As Boolean
 
     ''' <summary>
     ''' The field order and the 32-bit sizes must match the Win32 LASTINPUTINFO structure. dwTime is
@@ -287,8 +286,6 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Const WM_APPCOMMAND As UInt32 = &H319
-    Private Declare Auto Function SendMessage Lib "user32.dll" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal Msg As UInt32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     Private Sub plus_Click(sender As Object, e As EventArgs) Handles plus.Click
         ' In WM_APPCOMMAND the command sits in the high word of lParam. Here &HA is
