@@ -108,6 +108,7 @@ Partial Class Form1
         Me.directplay = New System.ComponentModel.BackgroundWorker()
         Me.h265_parametrable = New System.ComponentModel.BackgroundWorker()
         Me.Cut = New System.ComponentModel.BackgroundWorker()
+        Me.ProxyConvert = New System.ComponentModel.BackgroundWorker()
         Me.etat.SuspendLayout()
         Me.server.SuspendLayout()
         Me.encodage.SuspendLayout()
@@ -702,6 +703,10 @@ Partial Class Form1
         'Cut
         '
         Me.Cut.WorkerSupportsCancellation = True
+        '
+        'ProxyConvert
+        '
+        Me.ProxyConvert.WorkerSupportsCancellation = True
         '
         'Form1
         '

@@ -74,6 +74,7 @@ Partial Public Class Form1
 	Friend WithEvents directplay As System.ComponentModel.BackgroundWorker
 	Friend WithEvents h265_parametrable As System.ComponentModel.BackgroundWorker
 	Friend WithEvents Cut As System.ComponentModel.BackgroundWorker
+	Friend WithEvents ProxyConvert As System.ComponentModel.BackgroundWorker
 
 
 #Region "Declaration-Format"
@@ -118,8 +119,8 @@ Partial Public Class Form1
 	Private StopPlay As Integer
 
 	Private volume As String
-	Private entrelace As String
-	Private tff As String
+	Public Shared entrelace As String
+	Public Shared tff As String
 	''' <summary>
 	''' Shared fields keep one value for every Form1 instance and can be read from other classes
 	''' without a form reference.

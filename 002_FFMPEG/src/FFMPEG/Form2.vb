@@ -414,7 +414,7 @@ Public Class Form2
         End If
     End Sub
 
-    Private Sub calcul_CheckedChanged(sender As Object, e As EventArgs) Handles calcul.CheckedChanged
+    Public Sub calcul_CheckedChanged(sender As Object, e As EventArgs) Handles calcul.CheckedChanged
 
         If calcul.Checked Then
             calc = 1

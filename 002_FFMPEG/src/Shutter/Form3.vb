@@ -618,7 +618,7 @@ Public Class Form3
             Close()
         End If
         If Form1.ComboBox1.Text = "H.264" Or Form1.ComboBox1.Text = "H.265" Then
-            Form2.calcul()
+            If Form2.calcul.Checked Then Form2.calcul_CheckedChanged(Form2.calcul, EventArgs.Empty)
         End If
 
     End Sub

@@ -1,0 +1,64 @@
+#!/bin/bash
+# Builds and starts the two parts under Mono on Linux.
+#   ./run.sh test              install what is missing, build both parts, run all the tests
+#   ./run.sh converter [args]  start the converter (002_FFMPEG) beside its tools
+#   ./run.sh installer         start the tools installer (001_download) in an empty folder
+set -e
+ROOT=$(cd "$(dirname "$0")" && pwd)
+OUT=$ROOT/run
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3"
+
+setup() {
+    local missing=""
+    for p in $APT_PACKAGES; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
+    if [ -n "$missing" ]; then
+        apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q $missing
+    fi
+}
+
+build() {
+    mkdir -p "$OUT/app" "$OUT/tests"
+    dotnet build "$ROOT/001_download/src/download.csproj" -nologo -v q -o "$OUT/app"
+    dotnet build "$ROOT/002_FFMPEG/src/App.vbproj" -nologo -v q -o "$OUT/app"
+    gcc -shared -fPIC -O2 -o "$OUT/winpath.so" "$ROOT/stubs/winpath/winpath.c" -ldl
+    cp -r "$ROOT/stubs/tools/." "$OUT/app/"
+}
+
+build_tests() {
+    dotnet build "$ROOT/tests/ConverterTests/ConverterTests.vbproj" -nologo -v q -o "$OUT/tests"
+}
+
+# The code builds its paths with '\': the preload library maps them as Windows would.
+use_winpath() {
+    export LD_PRELOAD="$OUT/winpath.so"
+}
+
+display() {
+    if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
+}
+
+case "$1" in
+    test)
+        setup; build; build_tests
+        use_winpath
+        cd "$OUT/app"
+        display mono "$OUT/tests/ConverterTests.exe"
+        ;;
+    converter)
+        shift
+        [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
+        use_winpath
+        cd "$OUT/app"
+        display mono FFMPEG.exe "$@"
+        ;;
+    installer)
+        [ -f "$OUT/app/download.exe" ] || { setup; build; }
+        rm -rf "$OUT/installer"; mkdir -p "$OUT/installer"
+        cp "$OUT/app/download.exe" "$OUT/installer/"
+        use_winpath
+        cd "$OUT/installer"
+        display mono download.exe
+        ;;
+    *)
+        sed -n '2,5p' "$0"; exit 2 ;;
+esac
