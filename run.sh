@@ -28,9 +28,11 @@ build_tests() {
     dotnet build "$ROOT/tests/ConverterTests/ConverterTests.vbproj" -nologo -v q -o "$OUT/tests"
 }
 
-# The code builds its paths with '\': the preload library maps them as Windows would.
+# The code builds its paths with '\': the preload library maps them in the file calls as Windows
+# would, and MONO_IOMAP lets Mono's own path handling (Path, VB's FileSystem) read them too.
 use_winpath() {
-    export LD_PRELOAD="$OUT/winpath.so"
+    export LD_PRELOAD="$OUT/winpath.so" MONO_IOMAP=all
+    export PATH="$ROOT/stubs/desktop:$PATH" DESKTOP_OPEN_LOG="$OUT/desktop-open.log"
 }
 
 display() {

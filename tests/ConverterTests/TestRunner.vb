@@ -20,7 +20,7 @@ Module TestRunner
                     Console.WriteLine("PASS " & name)
                 Catch ex As TargetInvocationException
                     failed += 1
-                    Console.WriteLine("FAIL " & name & ": " & ex.InnerException.ToString())
+                    Console.WriteLine("FAIL " & name & ": " & ex.InnerException.ToString() & vbLf & "messages: " & String.Join(" | ", Ui.Messages))
                 Finally
                     Ui.CloseAll()
                 End Try
