@@ -33,6 +33,8 @@ build_tests() {
 use_winpath() {
     export LD_PRELOAD="$OUT/winpath.so" MONO_IOMAP=all
     export PATH="$ROOT/stubs/desktop:$PATH" DESKTOP_OPEN_LOG="$OUT/desktop-open.log"
+    # The regional settings of the French Windows the code was written for (decimal comma).
+    export LANG=fr_FR.UTF-8
 }
 
 display() {
