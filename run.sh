@@ -26,6 +26,17 @@ build() {
 
 build_tests() {
     dotnet build "$ROOT/tests/ConverterTests/ConverterTests.vbproj" -nologo -v q -o "$OUT/tests"
+    dotnet build "$ROOT/tests/DownloadTests/DownloadTests.csproj" -nologo -v q -o "$OUT/download-tests"
+}
+
+# The tools download site (stand-in, reached through the proxy setting) and the processor name
+# that the installer reads from the registry, as the host would hold it.
+download_site() {
+    "$ROOT/stubs/download-site/cpu-registry.sh"
+    python3 "$ROOT/stubs/download-site/server.py" 8765 > "$OUT/download-site.log" 2>&1 &
+    SITE_PID=$!
+    trap 'kill $SITE_PID 2>/dev/null' EXIT
+    export http_proxy=http://127.0.0.1:8765
 }
 
 # The code builds its paths with '\': the preload library maps them in the file calls as Windows
@@ -45,8 +56,11 @@ case "$1" in
     test)
         setup; build; build_tests
         use_winpath
+        status=0
+        (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
         cd "$OUT/app"
-        display mono "$OUT/tests/ConverterTests.exe"
+        display mono "$OUT/tests/ConverterTests.exe" || status=1
+        exit $status
         ;;
     converter)
         shift
@@ -59,6 +73,7 @@ case "$1" in
         [ -f "$OUT/app/download.exe" ] || { setup; build; }
         rm -rf "$OUT/installer"; mkdir -p "$OUT/installer"
         cp "$OUT/app/download.exe" "$OUT/installer/"
+        download_site
         use_winpath
         cd "$OUT/installer"
         display mono download.exe
