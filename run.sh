@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3"
 
 setup() {
     local missing=""
@@ -39,6 +39,13 @@ download_site() {
     export http_proxy=http://127.0.0.1:8765
 }
 
+# The stand-in disc (stubs/disc/disc.sh), made once, for the stand-in drive: the folder "D:" beside
+# the exe (stubs/tools/cdburner/cdbxpcmd.exe). The converter starts with it in the drive.
+disc() {
+    [ -d "$OUT/disc" ] || { "$ROOT/stubs/disc/disc.sh" "$OUT/disc.new" && mv "$OUT/disc.new" "$OUT/disc"; }
+    export STANDIN_DISC="$OUT/disc"
+}
+
 # The code builds its paths with '\': the preload library maps them in the file calls as Windows
 # would, and MONO_IOMAP lets Mono's own path handling (Path, VB's FileSystem) read them too.
 use_winpath() {
@@ -55,6 +62,7 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
+        disc
         use_winpath
         status=0
         (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
@@ -65,6 +73,7 @@ case "$1" in
     converter)
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
+        disc; [ -d "$OUT/app/D:" ] || cp -r "$OUT/disc" "$OUT/app/D:"
         use_winpath
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"

@@ -176,10 +176,10 @@ Partial Public Class Form1
                         ' and 12 gives Titre_12.wav.
                         If cpt < 10 Then
                             boxencode.Text = "En cours : " & drive & "Titre_0" & t & ".wav"
-                            sortiewav = " Titre_0" & t & ".wav"
+                            sortiewav = "Titre_0" & t & ".wav"
                         Else
                             boxencode.Text = "En cours : " & drive & "Titre_" & t & ".wav"
-                            sortiewav = " Titre_" & t & ".wav"
+                            sortiewav = "Titre_" & t & ".wav"
                         End If
 
                         If File.Exists(dest.Text & "\" & sortiewav) Then
@@ -197,7 +197,7 @@ Partial Public Class Form1
                             End If
                         End If
 
-                        objripcd.StartInfo.Arguments = "-H -t " & t & " " & Chr(34) & output & Chr(34) & sortiewav & " -max -no-infofile -device " & disk
+                        objripcd.StartInfo.Arguments = "-H -t " & t & " " & Chr(34) & output & sortiewav & Chr(34) & " -max -no-infofile -device " & disk
                         ripaudio()
                         If cancelled Then
                             ' Exit Do rather than Exit Sub, so opening the folder and deleting
@@ -225,10 +225,10 @@ Partial Public Class Form1
                     ' Val returns 0 for non-numeric text, which then takes the padded branch.
                     If Val(selectedtitle) < 10 Then
                         boxencode.Text = "En cours : " & drive & "Titre_0" & selectedtitle & ".wav"
-                        sortiewav = " Titre_0" & selectedtitle & ".wav"
+                        sortiewav = "Titre_0" & selectedtitle & ".wav"
                     Else
                         boxencode.Text = "En cours : " & drive & "Titre_" & selectedtitle & ".wav"
-                        sortiewav = " Titre_" & selectedtitle & ".wav"
+                        sortiewav = "Titre_" & selectedtitle & ".wav"
                     End If
 
                     If File.Exists(dest.Text & "\" & sortiewav) Then
@@ -244,7 +244,7 @@ Partial Public Class Form1
                         End If
                     End If
 
-                    objripcd.StartInfo.Arguments = "-H -t " & selectedtitle & " " & Chr(34) & output & Chr(34) & sortiewav & " -max -no-infofile -device " & disk
+                    objripcd.StartInfo.Arguments = "-H -t " & selectedtitle & " " & Chr(34) & output & sortiewav & Chr(34) & " -max -no-infofile -device " & disk
                     ripaudio()
                     If cancelled Then
                         Exit Sub
