@@ -5,7 +5,6 @@ Public Class DiscTests
 
     ' Empties the drive and the pile of ejected discs, then lays the stand-in disc in the drive.
     Private Shared Sub Drive(withDisc As Boolean)
-        GC.Collect() : GC.WaitForPendingFinalizers()
         If Directory.Exists("D:") Then Directory.Delete("D:", True)
         If Directory.Exists("ejected") Then Directory.Delete("ejected", True)
         If withDisc Then FileIO.FileSystem.CopyDirectory(Environment.GetEnvironmentVariable("STANDIN_DISC"), "D:")
