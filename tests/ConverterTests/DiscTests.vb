@@ -28,9 +28,9 @@ Public Class DiscTests
     Public Sub DvdBurnsEachClipOnABlankDisc()
         Dim folder = Media.NewFolder()
         Drive(True)
-        ' Burn? Yes; the disc in the drive is not blank (taken out); new copy? No; keep the file? No;
-        ' then the same for the second clip, with the drive holding a blank disc.
-        For Each reply In {DialogResult.Yes, DialogResult.OK, DialogResult.No, DialogResult.No, DialogResult.Yes, DialogResult.No, DialogResult.No}
+        ' Burn? Yes; the disc in the drive is not blank (it is taken out); new copy? Yes, on a new disc;
+        ' new copy? No; keep the file? No; then the second clip, on the blank disc in the drive.
+        For Each reply In {DialogResult.Yes, DialogResult.OK, DialogResult.Yes, DialogResult.OK, DialogResult.No, DialogResult.No, DialogResult.Yes, DialogResult.No, DialogResult.No}
             Ui.Answers.Enqueue(reply)
         Next
         Dim form = Ui.MainForm()
@@ -39,11 +39,12 @@ Public Class DiscTests
         form.demarrer.PerformClick()
         Ui.WaitFor(Function() form.demarrer.Enabled)
         Assert.Equal("Création DVD terminé !", form.boxencode.Text)
-        Assert.Equal("2", form.fencode.Text)
+        Assert.Equal("3", form.fencode.Text)
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Veuillez insérer un DVD vierge"))
-        ' ejected/1 is the stand-in disc; 2 and 3 the burned ones, each ejected after burning.
-        Assert.Equal("mpeg2video,720,576", Media.Run("ffprobe", "-v error -select_streams v:0 -show_entries stream=codec_name,width,height -of csv=p=0 ejected/2/VIDEO_TS/VTS_01_1.VOB").TrimEnd(","c))
-        Assert.True(File.Exists("ejected/3/VIDEO_TS/VIDEO_TS.IFO"))
+        ' ejected/1 is the stand-in disc; 2, 3 (the copy) and 4 the burned ones, each ejected after burning.
+        Assert.Equal("mpeg2video,720,576", Media.Run("ffprobe", "-v error -select_streams v:0 -show_entries stream=codec_name,width,height -of csv=p=0 ejected/3/VIDEO_TS/VTS_01_1.VOB").TrimEnd(","c))
+        Assert.True(File.Exists("ejected/2/VIDEO_TS/VIDEO_TS.IFO"))
+        Assert.True(File.Exists("ejected/4/VIDEO_TS/VIDEO_TS.IFO"))
         Assert.False(Directory.Exists("D:"))
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub

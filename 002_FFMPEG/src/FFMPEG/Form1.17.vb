@@ -61,13 +61,13 @@ Partial Public Class Form1
                     burnagain = MessageBox.Show("Voulez-vous faire une nouvelle copie ?", "DVD terminé", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                     If burnagain = 6 Then
                         MessageBox.Show("Insérez un nouveau DVD", "Nouvelle copie", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-                        objburn.StartInfo.Arguments = "--burn-video -device:" + disk + " -name:" + (fich1) + " -folder[\]:" + """" + Path.GetDirectoryName(fich) + """"
                         boxencode.ForeColor = Color.DarkGray
                         boxencode.Text = "Vérification du disque"
                         Do
                             closes()
                             checkdisk()
                         Loop While check = True
+                        objburn.StartInfo.Arguments = "--burn-video -device:" + disk + " -name:" + (fich1) + " -folder[\]:" + """" + Path.GetDirectoryName(fich) + """"
                         burndvd()
                     End If
                 Loop Until burnagain = 7
@@ -233,13 +233,13 @@ Partial Public Class Form1
                     burnagain = MessageBox.Show("Voulez-vous faire une nouvelle copie ?", "DVD terminé", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                     If burnagain = 6 Then
                         MessageBox.Show("Insérez un nouveau DVD", "Nouvelle copie", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
-                        objburn.StartInfo.Arguments = "--burn-video -device:" + disk + " -name:" + (fileName) + " -folder[\]:" + """" + dirTemp + "dvd\VIDEO_TS" + """"
                         boxencode.ForeColor = Color.DarkGray
                         boxencode.Text = "Vérification du disque"
                         Do
                             closes()
                             checkdisk()
                         Loop While check = True
+                        objburn.StartInfo.Arguments = "--burn-video -device:" + disk + " -name:" + (fileName) + " -folder[\]:" + """" + dirTemp + "dvd\VIDEO_TS" + """"
                         burndvd()
                     End If
                 Loop Until burnagain = 7
