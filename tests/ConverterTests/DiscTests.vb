@@ -10,9 +10,8 @@ Public Class DiscTests
         If withDisc Then FileIO.FileSystem.CopyDirectory(Environment.GetEnvironmentVariable("STANDIN_DISC"), "D:")
     End Sub
 
-    ' Acts as the user on a form that a job shows on its worker thread (the first open T, once
-    ' visible), on that thread, then waits for it to close without running this thread's messages:
-    ' Mono's single caret (of the form's text box) must not be drawn here while that thread frees it.
+    ' Acts as the user, on its own thread, on a form that a job shows from its worker thread (the
+    ' first open T, once visible).
     Private Shared Sub Answer(Of T As Form)(title As String, user As Action(Of T))
         Dim found As T = Nothing
         Ui.WaitFor(Function()
@@ -20,8 +19,6 @@ Public Class DiscTests
                        Return found IsNot Nothing
                    End Function)
         found.Invoke(Sub() user(found))
-        Do While found.Visible : Threading.Thread.Sleep(20) : Loop
-        Threading.Thread.Sleep(500)
     End Sub
 
     <Fact>
