@@ -35,7 +35,7 @@ Partial Public Class Form1
                         'A PROJECT FILE
                         If System.IO.Path.GetFileName(tabligne(i)) = "Projet.enc" Then
                             Montage.ask = False
-                            Montage.workflow = System.IO.Path.GetFullPath(tabligne(i)).Replace("\Projet.enc", "")
+                            Montage.workflow = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(tabligne(i)))
                             Montage.Show()
                             GoTo suite
                         End If

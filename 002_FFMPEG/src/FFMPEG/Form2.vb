@@ -395,6 +395,7 @@ Public Class Form2
             Form3.start2 = Nothing
             Form3.start3 = Nothing
             Form3.start4 = Nothing
+            Form3.start = Nothing
             Form3.length1 = Nothing
             Form3.length2 = Nothing
             Form3.length3 = Nothing

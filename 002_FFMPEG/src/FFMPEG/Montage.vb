@@ -375,6 +375,7 @@ Public Class Montage
                     For Each Fichier2 In Form1.ListBox1.Items
                         If Path.GetFileName(Fichier2) = Fichier.Text Then
                             sw.Write("file '" & Fichier2 & "'" & vbCrLf)
+                            ToRead = Fichier2
                             Exit For
                         End If
                     Next
@@ -413,8 +414,9 @@ Public Class Montage
         Else
             ResolutionAudio = Nothing
         End If
-        Form1.objProcess.StartInfo.Arguments = " -threads 8 -autoexit -f concat -i " & Suppression & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -acodec copy -vcodec copy " & Chr(34) & workflow & "\Rendus\Video" & Path.GetExtension(ToRead) & Chr(34)
+        Form1.objProcess.StartInfo.Arguments = " -threads 8 -y -f concat " & Suppression & "-i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -acodec copy -vcodec copy " & Chr(34) & workflow & "\Rendus\Video" & Path.GetExtension(ToRead) & Chr(34)
         Form1.start()
+        PlayFilm.StartInfo.Arguments = " -autoexit " & Chr(34) & workflow & "\Rendus\Video" & Path.GetExtension(ToRead) & Chr(34)
         PlayFilm.Start()
         ' Blocks this thread until the player window is closed. The temporary lists are deleted
         ' only afterwards.
@@ -488,7 +490,7 @@ Public Class Montage
         End If
         ' Renders the whole sequence, regardless of the Timeline position, into Export.mov in the
         ' work folder.
-        Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat -i " & Suppression & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -vcodec qtrle -pix_fmt yuv422p10 " & Chr(34) & workflow & "\Export.mov" & Chr(34)
+        Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat " & Suppression & "-i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -vcodec qtrle -pix_fmt yuv422p10 " & Chr(34) & workflow & "\Export.mov" & Chr(34)
         Form1.Show()
         Form1.ProgressBar2.Show()
         MsgBox(Form1.objProcess.StartInfo.Arguments)

@@ -1,0 +1,213 @@
+' Cut without compression (in and out points in Form3), StoryBoard and Montage, each worked from
+' the main window as a user would.
+Public Class EditTests
+
+    ' In point by stepping the player, out point by stepping its second player, the full screen view
+    ' open meanwhile; the cut replaces the source (overwrite answered Yes).
+    <Fact>
+    Public Sub CutBetweenPointsChosenInThePlayer()
+        Dim clip = Media.Clip(Media.NewFolder(), "clip.mp4", 3)
+        Dim form = Ui.MainForm()
+        Dim points = OpenPoints(form, clip)
+        Try
+            points.play.PerformClick()
+            points.play.PerformClick()
+            Ui.WaitFor(Function() points.suivante.Enabled AndAlso points.Full.Enabled)
+            For n = 1 To 100 : points.précédente.PerformClick() : Next
+            For n = 1 To 12 : points.suivante.PerformClick() : Next
+            points.sortie.Checked = True
+            Ui.WaitFor(Function() points.suivante2.Enabled)
+            For n = 1 To 50 : points.suivante2.PerformClick() : Next
+            points.Full.PerformClick()
+            Dim full = My.MyProject.Forms.Fullscreen
+            Ui.WaitFor(Function() points.dframe.Text = "12" AndAlso points.ssec.Text = "02" AndAlso full.QTplayerClone2.URL = clip)
+            points.Button1.PerformClick()
+            Assert.Equal(" -ss 00:00:00.480", Shutter.Form3.start)
+            Ui.Answers.Enqueue(DialogResult.Yes)
+            form.demarrer.PerformClick()
+            Ui.WaitFor(Function() form.demarrer.Enabled)
+            Assert.Equal("Coupe terminée !", form.boxencode.Text)
+            Assert.InRange(Val(Media.Probe(clip, "format=duration")), 1.5, 1.6)
+            points.Close()
+            Assert.False(full.Visible)
+        Finally
+            My.MyProject.Forms.Form2.inandout.Checked = False
+        End Try
+    End Sub
+
+    ' An .mkv has no movie in the player: Yes converts it to a proxy and the window comes back
+    ' playing it; closing the window removes the proxy.
+    <Fact>
+    Public Sub FileThePlayerCannotReadIsPlayedFromAProxy()
+        Dim clip = Media.Clip(Media.NewFolder(), "clip.mkv", 1)
+        Dim form = Ui.MainForm()
+        Dim points = OpenPoints(form, clip)
+        Try
+            Ui.Answers.Enqueue(DialogResult.Yes)
+            points.play.PerformClick()
+            Assert.False(points.Visible)
+            Ui.WaitFor(Function() points.Visible)
+            Assert.Equal(FFMPEG.Form1.ProxyFile, points.QTplayer.URL)
+            Assert.Equal("Pause", points.play.Text)
+            Assert.Equal("h264", Media.Probe(FFMPEG.Form1.ProxyFile, "stream=codec_name", "v:0"))
+            points.Close()
+            Assert.False(Directory.Exists(Path.GetDirectoryName(FFMPEG.Form1.ProxyFile)))
+        Finally
+            My.MyProject.Forms.Form2.inandout.Checked = False
+        End Try
+    End Sub
+
+    ' An in point typed in manual mode, then the in/out option unticked: a later conversion takes
+    ' the whole file again.
+    <Fact>
+    Public Sub UntickedPointsNoLongerTrim()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        Dim points = OpenPoints(form, Media.Clip(folder, "clip.mp4", 2))
+        points.manuel.Checked = True
+        points.dframe.Text = "12"
+        points.Button1.PerformClick()
+        My.MyProject.Forms.Form2.inandout.Checked = False
+        form.ComboBox1.Text = "WAV"
+        form.demarrer.PerformClick()
+        Ui.WaitFor(Function() form.demarrer.Enabled)
+        Assert.InRange(Val(Media.Probe(Path.Combine(folder, "clip.wav"), "format=duration")), 2, 2.1)
+    End Sub
+
+    ' Cut chosen as the function with no points yet: the settings' in/out option opens Form3 on
+    ' the first file of the list.
+    Private Shared Function OpenPoints(form As FFMPEG.Form1, clip As String) As Shutter.Form3
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.Add(clip)
+        form.ComboBox1.Text = "Coupe sans compression"
+        form.demarrer.PerformClick()
+        Dim points = My.MyProject.Forms.Form3
+        Ui.WaitFor(Function() points.Visible AndAlso points.TextBox1.Text = clip AndAlso form.Label2.Text = "1")
+        Return points
+    End Function
+
+    ' The analysis runs at once with the default sensitivity (80), again at 40 (only the sharpest
+    ' cut), then the shots are saved (edit list, script, thumbnails) in a folder named in the dialog.
+    <Fact>
+    Public Sub StoryBoardFindsTheShotsAndSavesThem()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.Add(Shots(folder))
+        form.ComboBox1.Text = "StoryBoard"
+        form.demarrer.PerformClick()
+        Dim board = My.MyProject.Forms.StoryBoardForm
+        Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
+        Assert.Equal({"00:00:00:01 4 sec", "00:00:04:00 4 sec", "00:00:08:00 4 sec"}, Rows(board))
+        Assert.Equal(3, board.ImageList1.Images.Count)
+        board.tolerance.Value = 40
+        board.Analyse.PerformClick()
+        Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
+        Assert.Equal({"00:00:00:01 4 sec", "00:00:04:00 8 sec"}, Rows(board))
+        Dim saved = Path.Combine(folder, "plans")
+        Answer(saved)
+        board.save.PerformClick()
+        Assert.Contains("001  AY       AA/V  C        00:00:00:01 00:00:04:00 00:00:00:01 00:00:04:00", File.ReadAllText(Path.Combine(saved, "plans.edl")))
+        Assert.Equal({"Plan : 1  Timecode : 00:00:00:01  Durée : 4 sec", "Plan : 2  Timecode : 00:00:04:00  Durée : 8 sec"}, File.ReadAllLines(Path.Combine(saved, "script.txt")))
+        Assert.Equal({"1.bmp", "2.bmp"}, Directory.GetFiles(Path.Combine(saved, "Vignettes")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal("Analyse terminée !", form.boxencode.Text)
+        board.Close()
+        Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
+    End Sub
+
+    Private Shared Function Rows(board As Shutter.StoryBoardForm) As String()
+        Return board.ListView1.Items.Cast(Of ListViewItem)().Select(Function(r) r.SubItems(2).Text & " " & r.SubItems(3).Text).ToArray()
+    End Function
+
+    ' Three shots of four seconds (test picture, colour bars, red), large enough pictures that the
+    ' analysis takes a moment between shots: the window picks up each shot on its timer.
+    Private Shared Function Shots(folder As String) As String
+        Dim file = Path.Combine(folder, "shots.mp4")
+        Media.Run("ffmpeg", "-v error -y -f lavfi -i testsrc=d=4:s=1920x1080:r=25 -f lavfi -i smptebars=d=4:s=1920x1080:r=25 -f lavfi -i color=red:d=4:s=1920x1080:r=25 -filter_complex concat=n=3:v=1:a=0 -pix_fmt yuv420p """ & file & """")
+        Return file
+    End Function
+
+    ' Montage in a chosen folder: thumbnails of the list, a sequence built by double clicks and
+    ' trimmed with Delete, music added, played from the timeline position (the player closes at the
+    ' end), the project saved, and the sequence exported without its sound.
+    <Fact>
+    Public Sub MontagePlaysSavesAndExportsASequence()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.AddRange({Media.Clip(folder, "a.mov", 1), Media.Clip(folder, "b.mov", 2), Media.Tone(folder, "music.wav", 3)})
+        form.ComboBox1.Text = "Montage"
+        Answer(folder)
+        form.demarrer.PerformClick()
+        Dim edit = My.MyProject.Forms.Montage
+        Ui.WaitFor(Function() edit.liste.Visible)
+        Dim work = folder & "\Montage"
+        Assert.Equal({"a.jpg", "b.jpg"}, Directory.GetFiles(work & "\Thumbnails").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        For Each name In {"a.mov", "b.mov", "a.mov", "music.wav"}
+            edit.Thumbnails.SelectedItems.Clear()
+            edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
+            Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        Next
+        edit.Timeline.Value = 2
+        Raise(edit.Timeline, "OnScroll", EventArgs.Empty)
+        Raise(edit.Sequence, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+        Assert.Equal({"a.mov", "b.mov"}, edit.Sequence.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal({"music.wav"}, edit.Musiques.Items.Cast(Of String)())
+        edit.Timeline.Value = 1
+        Raise(edit.Timeline, "OnScroll", EventArgs.Empty)
+        Dim player = Threading.Tasks.Task.Run(Sub() ' a player left running would hold the window
+                                                  Threading.Thread.Sleep(30000)
+                                                  For Each p In Process.GetProcessesByName("ffplay")
+                                                      If File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(folder) Then p.Kill()
+                                                  Next
+                                              End Sub)
+        edit.Play.PerformClick()
+        Assert.Equal("h264,2.000000" & vbLf & "pcm_s16le,3.000000", Media.Run("ffprobe", "-v error -show_entries stream=codec_name,duration -of csv=p=0 """ & work & "\Rendus\Video.mov" & """"))
+        edit.Save.PerformClick()
+        Assert.Equal({work & "\Thumbnails\a.mov", work & "\Thumbnails\b.mov", "Source : " & form.ListBox1.Items(0), "Source : " & form.ListBox1.Items(1), "Source : " & form.ListBox1.Items(2)}, File.ReadAllLines(work & "\Projet.enc"))
+        edit.NoSound.Checked = True
+        edit.Export.PerformClick()
+        Assert.False(edit.Visible)
+        Dim export = work & "\Export.mov"
+        Assert.Equal({export}, form.ListBox1.Items.Cast(Of String)())
+        Assert.Equal("qtrle", Media.Run("ffprobe", "-v error -show_entries stream=codec_name -of csv=p=0 """ & export & """"))
+        Assert.InRange(Val(Media.Probe(export, "format=duration")), 3, 3.1)
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("Export non compressé terminé"))
+    End Sub
+
+    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+    End Sub
+
+    ' The next file or folder dialog is answered with this path and its OK button, as a user would.
+    Private Shared WithEvents answerer As Timer
+    Private Shared ReadOnly answers As New Queue(Of String)
+
+    Private Shared Sub Answer(path As String)
+        If answerer Is Nothing Then answerer = New Timer With {.Interval = 100} : answerer.Start()
+        answers.Enqueue(path)
+    End Sub
+
+    Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+        If box Is Nothing OrElse answers.Count = 0 Then Return
+        Dim dialog = Field(box, "owner")
+        Dim answer = answers.Dequeue()
+        If TypeOf dialog Is FolderBrowserDialog Then
+            CType(dialog, FolderBrowserDialog).SelectedPath = answer
+            CType(Field(dialog, "okButton"), Button).PerformClick()
+        Else
+            CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = answer
+            CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+        End If
+    End Sub
+
+    Private Shared Function Field(owner As Object, name As String) As Object
+        Dim type = owner.GetType()
+        Do Until type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) IsNot Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(owner)
+    End Function
+
+End Class
