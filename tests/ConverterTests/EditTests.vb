@@ -155,7 +155,7 @@ Public Class EditTests
         Assert.Equal({"music.wav"}, edit.Musiques.Items.Cast(Of String)())
         edit.Timeline.Value = 1
         Raise(edit.Timeline, "OnScroll", EventArgs.Empty)
-        Dim player = Threading.Tasks.Task.Run(Sub() ' a player left running would hold the window
+        Threading.Tasks.Task.Run(Sub() ' a player left running would hold the window
                                                   Threading.Thread.Sleep(30000)
                                                   For Each p In Process.GetProcessesByName("ffplay")
                                                       If File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(folder) Then p.Kill()
