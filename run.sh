@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3 python3-pyftpdlib python3-aiosmtpd"
 
 setup() {
     local missing=""
@@ -37,6 +37,20 @@ use_winpath() {
     export LANG=fr_FR.UTF-8
 }
 
+# Network stand-ins (stubs/net): the code's host names point here (/etc/hosts), the stand-in CA is
+# trusted, and the FTP, SMTP and web servers listen on 127.0.0.1 until this script ends. The
+# desktop (where web videos and updates land) is run/Desktop.
+net_servers() {
+    grep -qw smtp.gmail.com /etc/hosts || echo "127.0.0.1 ftp.updates.example downloads.example smtp.gmail.com" >> /etc/hosts
+    "$ROOT/stubs/net/ca.sh" "$OUT/net"
+    export NET_STUBS="$OUT/net" XDG_DESKTOP_DIR="$OUT/Desktop"
+    mkdir -p "$XDG_DESKTOP_DIR"; rm -f "$OUT/net/ready"
+    /usr/bin/python3 "$ROOT/stubs/net/servers.py" "$OUT/net" "$OUT/app/FFMPEG.exe" > "$OUT/net/servers.log" 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
+    for i in $(seq 100); do [ -f "$OUT/net/ready" ] && return; sleep 0.1; done
+    echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
+}
+
 display() {
     if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
 }
@@ -44,14 +58,14 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
-        use_winpath
+        net_servers; use_winpath
         cd "$OUT/app"
         display mono "$OUT/tests/ConverterTests.exe"
         ;;
     converter)
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
-        use_winpath
+        net_servers; use_winpath
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;

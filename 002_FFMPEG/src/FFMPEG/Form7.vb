@@ -24,6 +24,8 @@ Public Class Form7
     ''' </summary>
     Private Sub OK_Click(sender As System.Object, e As System.EventArgs) Handles OK.Click
         FTP = adresse.Text.Trim().TrimEnd("/"c)
+        ' The callers make a Uri of it, so a bare server name gets the ftp scheme.
+        If FTP <> "" And Not FTP.Contains("://") Then FTP = "ftp://" & FTP
         FTPuser = utilisateur.Text
         FTPpass = motdepasse.Text
         FTPmail = mail.Text.Trim()
