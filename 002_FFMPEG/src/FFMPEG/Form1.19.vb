@@ -571,8 +571,9 @@ Partial Public Class Form1
         uurl = New Uri(Form7.FTP & "/" & filename)
         myFtpUploadWebClient.Credentials = New NetworkCredential(Form7.FTPuser, Form7.FTPpass)
         ' UploadFileAsync returns at once. Progress and completion arrive through the WebClient
-        ' events.
-        myFtpUploadWebClient.UploadFileAsync(uurl, uploadfile)
+        ' events. The workers call upload(): started from the window's thread, the events arrive
+        ' there one by one instead of on several pool threads setting the same controls at once.
+        Invoke(Sub() myFtpUploadWebClient.UploadFileAsync(uurl, uploadfile))
         demarrer.Enabled = False
     End Sub
 
