@@ -3,13 +3,20 @@
  * this library turns each "\" into "/" in the path given to the libc file calls that Mono and the
  * external programs use, and mkdir of such a path makes the missing parent folders, as
  * Directory.CreateDirectory does on Windows (Mono sees "a\b\c" as one name and asks for it alone).
- * LD_PRELOAD is inherited, so the programs the converter starts get the same mapping.
+ * LD_PRELOAD is inherited, so the programs the converter starts get the same mapping. A new .exe
+ * file is made runnable, as Windows runs any .exe.
+ * It also stands in for Windows' ShellExecute (Process.Start of a folder, a document or a web
+ * address opens it with the desktop's program): Mono 6.8 runs the name as a program, and its
+ * xdg-open fallback is never reached (it keeps the first try's FALSE). So, in Mono, a name that
+ * its program check (access R_OK, access X_OK, stat; then access X_OK, stat) finds no program is
+ * shown as one, and exec of it runs "xdg-open name" (xdg-open found on PATH) instead.
  * Build: gcc -shared -fPIC -O2 -o winpath.so winpath.c -ldl
  * Use:   LD_PRELOAD=/full/path/winpath.so mono FFMPEG.exe
  */
 #define _GNU_SOURCE
 #include <dirent.h>
 #include <dlfcn.h>
+#include <errno.h>
 #include <fcntl.h>
 #include <limits.h>
 #include <spawn.h>
@@ -17,6 +24,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <strings.h>
 #include <sys/stat.h>
 #include <sys/statfs.h>
 #include <sys/statvfs.h>
@@ -39,7 +47,7 @@ char *__realpath_chk(const char *, char *, size_t);
     X(renameat) X(link) X(symlink) X(readlink) X(opendir) X(chdir) X(realpath) X(__realpath_chk) \
     X(truncate) X(truncate64) X(utime) X(utimes) X(utimensat) X(chmod) X(chown) X(lchown) \
     X(statfs) X(statvfs) X(mkstemp) X(mkstemp64) X(execve) X(execv) X(execvp) X(posix_spawn) \
-    X(posix_spawnp)
+    X(posix_spawnp) X(execvpe)
 #define PTR(n) static __typeof__(n) *r_##n;
 ALL(PTR)
 #define R(n) ({ if (!r_##n) r_##n = dlsym(RTLD_NEXT, #n); r_##n; })
@@ -58,11 +66,14 @@ static const char *wp(const char *p, char *b)
     return b;
 }
 
+/* A new .exe file can be run, as Windows runs any .exe by its name. */
+static int exe(const char *p) { size_t n = strlen(p); return n > 4 && !strcasecmp(p + n - 4, ".exe"); }
+
 /* F: a function whose path is argument p; the body calls R(name) with p mapped. */
 #define F(ret, name, params, args) \
     ret name params { char b[PATH_MAX]; p = wp(p, b); return R(name) args; }
 #define MODE va_list a; mode_t m = 0; if (f & (O_CREAT | O_TMPFILE)) { va_start(a, f); \
-    m = va_arg(a, mode_t); va_end(a); }
+    m = va_arg(a, mode_t); va_end(a); if (exe(p)) m |= 0111; }
 
 int open(const char *p, int f, ...) { char b[PATH_MAX]; MODE return R(open)(wp(p, b), f, m); }
 int open64(const char *p, int f, ...) { char b[PATH_MAX]; MODE return R(open64)(wp(p, b), f, m); }
@@ -80,7 +91,6 @@ F(FILE *, fopen, (const char *p, const char *m), (p, m))
 F(FILE *, fopen64, (const char *p, const char *m), (p, m))
 F(FILE *, freopen, (const char *p, const char *m, FILE *s), (p, m, s))
 F(FILE *, freopen64, (const char *p, const char *m, FILE *s), (p, m, s))
-F(int, stat, (const char *p, struct stat *s), (p, s))
 F(int, stat64, (const char *p, struct stat64 *s), (p, s))
 F(int, lstat, (const char *p, struct stat *s), (p, s))
 F(int, lstat64, (const char *p, struct stat64 *s), (p, s))
@@ -95,7 +105,6 @@ int __lxstat64(int v, const char *p, struct stat64 *s) { return lstat64(p, s); }
 int __fxstatat(int v, int d, const char *p, struct stat *s, int f) { return fstatat(d, p, s, f); }
 int __fxstatat64(int v, int d, const char *p, struct stat64 *s, int f)
 { return fstatat64(d, p, s, f); }
-F(int, access, (const char *p, int m), (p, m))
 F(int, euidaccess, (const char *p, int m), (p, m))
 F(int, faccessat, (int d, const char *p, int m, int f), (d, p, m, f))
 F(int, mkdirat, (int d, const char *p, mode_t m), (d, p, m))
@@ -118,7 +127,6 @@ F(int, chown, (const char *p, uid_t u, gid_t g), (p, u, g))
 F(int, lchown, (const char *p, uid_t u, gid_t g), (p, u, g))
 F(int, statfs, (const char *p, struct statfs *s), (p, s))
 F(int, statvfs, (const char *restrict p, struct statvfs *restrict s), (p, s))
-F(int, execve, (const char *p, char *const v[], char *const e[]), (p, v, e))
 F(int, execv, (const char *p, char *const v[]), (p, v))
 F(int, execvp, (const char *p, char *const v[]), (p, v))
 F(int, posix_spawn, (pid_t *restrict i, const char *restrict p,
@@ -127,6 +135,46 @@ F(int, posix_spawn, (pid_t *restrict i, const char *restrict p,
 F(int, posix_spawnp, (pid_t *restrict i, const char *restrict p,
     const posix_spawn_file_actions_t *a, const posix_spawnattr_t *restrict t,
     char *const v[restrict], char *const e[restrict]), (i, p, a, t, v, e))
+
+/* ShellExecute (see top): sh is the name Mono's check is on in this thread, sr that its R_OK
+ * was the last access, sn how many stats of it still show a program, sx that exec hands it on. */
+static __thread char sh[PATH_MAX];
+static __thread int sr, sn, sx;
+int access(const char *p, int m)
+{
+    char b[PATH_MAX];
+    struct stat s;
+    int r = sr;
+    p = wp(p, b);
+    sr = 0;
+    if (m == R_OK && !strncmp(program_invocation_short_name, "mono", 4) && strlen(p) < PATH_MAX)
+        { strcpy(sh, p); sr = 1; sn = sx = 0; }
+    else if (m == X_OK && (r || sn) && !strcmp(p, sh)) {
+        if (sn) return 0;
+        if (R(stat)(p, &s) ? strstr(p, "://") != NULL : S_ISDIR(s.st_mode)
+            || (S_ISREG(s.st_mode) && R(access)(p, X_OK))) { sn = 2; sx = 1; return 0; }
+    }
+    return R(access)(p, m);
+}
+int stat(const char *p, struct stat *s)
+{
+    char b[PATH_MAX];
+    p = wp(p, b);
+    if (!sn || strcmp(p, sh)) return R(stat)(p, s);
+    sn--;
+    if (R(stat)(p, s)) memset(s, 0, sizeof *s);
+    s->st_mode = S_IFREG | 0755;
+    return 0;
+}
+int execve(const char *p, char *const v[], char *const e[])
+{
+    char b[PATH_MAX], *o[3] = { "xdg-open", NULL, NULL }, *u;
+    p = wp(p, b);
+    if (!sx || strcmp(p, sh)) return R(execve)(p, v, e);
+    o[1] = (u = strstr(sh, "://")) ? u : sh;
+    while (u && o[1] > sh && o[1][-1] != '/') o[1]--;
+    return R(execvpe)(o[0], o, e);
+}
 
 /* Two paths. */
 int rename(const char *p, const char *q)

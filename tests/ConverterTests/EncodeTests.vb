@@ -2,7 +2,6 @@ Public Class EncodeTests
 
     Private Shared Function Encode(functionName As String, ParamArray files As String()) As FFMPEG.Form1
         Dim form = Ui.MainForm()
-        form.CheckBox2.Checked = False
         form.ListBox1.Items.AddRange(files)
         form.ComboBox1.Text = functionName
         form.demarrer.PerformClick()
