@@ -14,6 +14,9 @@ Module Ui
         Dim form = My.MyProject.Forms.Form1
         If Not form.Visible Then form.Show()
         Application.DoEvents()
+        ' The update check started when the window shows may ask a question; its box blocks the
+        ' window's buttons until answered, so a job starts once the check is over.
+        WaitFor(Function() Not form.newversion.IsBusy)
         Return form
     End Function
 
