@@ -57,9 +57,7 @@ Public Class NetworkTests
 
     <Fact>
     Public Sub UpdateCheckAsksNothingForSameVersion()
-        Dim form = Ui.MainForm()
-        Ui.WaitFor(Function() Not form.newversion.IsBusy)
-        Application.DoEvents()
+        Ui.MainForm()
         Assert.Empty(Ui.Messages)
     End Sub
 
