@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3 python3-pyftpdlib python3-aiosmtpd"
 
 setup() {
     local missing=""
@@ -26,6 +26,17 @@ build() {
 
 build_tests() {
     dotnet build "$ROOT/tests/ConverterTests/ConverterTests.vbproj" -nologo -v q -o "$OUT/tests"
+    dotnet build "$ROOT/tests/DownloadTests/DownloadTests.csproj" -nologo -v q -o "$OUT/download-tests"
+}
+
+# The tools download site (stand-in, reached through the proxy setting) and the processor name
+# that the installer reads from the registry, as the host would hold it.
+download_site() {
+    "$ROOT/stubs/download-site/cpu-registry.sh"
+    python3 "$ROOT/stubs/download-site/server.py" 8765 > "$OUT/download-site.log" 2>&1 &
+    SITE_PID=$!
+    trap 'kill $SITE_PID 2>/dev/null' EXIT
+    export http_proxy=http://127.0.0.1:8765
 }
 
 # The code builds its paths with '\': the preload library maps them in the file calls as Windows
@@ -37,6 +48,20 @@ use_winpath() {
     export LANG=fr_FR.UTF-8
 }
 
+# Network stand-ins (stubs/net): the code's host names point here (/etc/hosts), the stand-in CA is
+# trusted, and the FTP, SMTP and web servers listen on 127.0.0.1 until this script ends. The
+# desktop (where web videos and updates land) is run/Desktop.
+net_servers() {
+    grep -qw smtp.gmail.com /etc/hosts || echo "127.0.0.1 ftp.updates.example downloads.example smtp.gmail.com" >> /etc/hosts
+    "$ROOT/stubs/net/ca.sh" "$OUT/net"
+    export NET_STUBS="$OUT/net" XDG_DESKTOP_DIR="$OUT/Desktop"
+    mkdir -p "$XDG_DESKTOP_DIR"; rm -f "$OUT/net/ready"
+    /usr/bin/python3 "$ROOT/stubs/net/servers.py" "$OUT/net" "$OUT/app/FFMPEG.exe" > "$OUT/net/servers.log" 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
+    for i in $(seq 100); do [ -f "$OUT/net/ready" ] && return; sleep 0.1; done
+    echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
+}
+
 display() {
     if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
 }
@@ -44,14 +69,17 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
-        use_winpath
+        net_servers; use_winpath
+        status=0
+        (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
         cd "$OUT/app"
-        display mono "$OUT/tests/ConverterTests.exe"
+        display mono "$OUT/tests/ConverterTests.exe" || status=1
+        exit $status
         ;;
     converter)
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
-        use_winpath
+        net_servers; use_winpath
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;
@@ -59,6 +87,7 @@ case "$1" in
         [ -f "$OUT/app/download.exe" ] || { setup; build; }
         rm -rf "$OUT/installer"; mkdir -p "$OUT/installer"
         cp "$OUT/app/download.exe" "$OUT/installer/"
+        download_site
         use_winpath
         cd "$OUT/installer"
         display mono download.exe
