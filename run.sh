@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3 xdotool"
 
 setup() {
     local missing=""
@@ -37,6 +37,11 @@ use_winpath() {
     export LANG=fr_FR.UTF-8
 }
 
+# No sound card here: SDL's silent output stands in for it, so ffplay plays at its pace.
+no_sound_card() {
+    [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy
+}
+
 display() {
     if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
 }
@@ -44,14 +49,14 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
-        use_winpath
+        use_winpath; no_sound_card
         cd "$OUT/app"
         display mono "$OUT/tests/ConverterTests.exe"
         ;;
     converter)
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
-        use_winpath
+        use_winpath; no_sound_card
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;

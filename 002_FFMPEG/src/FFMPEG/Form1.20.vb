@@ -184,7 +184,7 @@ Partial Public Class Form1
             ' in point, the third codeEXT. It needs at least three lines.
             If ext = ".enc" Then
                 Dim reader As StreamReader = New StreamReader(ListeFichier(n))
-                Dim text() As String = reader.ReadToEnd().Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+                Dim text() As String = reader.ReadToEnd().Split(New String() {vbCrLf}, StringSplitOptions.None)
                 ComboBox1.Text = text(0)
                 inpoint = text(1)
                 codeEXT = text(2)

@@ -35,7 +35,7 @@ Partial Public Class Form1
                         'A PROJECT FILE
                         If System.IO.Path.GetFileName(tabligne(i)) = "Projet.enc" Then
                             Montage.ask = False
-                            Montage.workflow = System.IO.Path.GetFullPath(tabligne(i)).Replace("\Projet.enc", "")
+                            Montage.workflow = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(tabligne(i)))
                             Montage.Show()
                             GoTo suite
                         End If
@@ -46,7 +46,7 @@ Partial Public Class Form1
                             Dim metadata As String
                             metadata = objReader.ReadToEnd()
                             objReader.Close()
-                            Dim tablig() As String = metadata.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+                            Dim tablig() As String = metadata.Split(New String() {vbCrLf}, StringSplitOptions.None)
                             ComboBox1.Text = tablig(0)
                             If tablig(1) <> Nothing Then
                                 Dim timeraw() As String = tablig(1).Split(":"c)
