@@ -48,17 +48,18 @@ Public Class ListTests
         Ui.WaitFor(Function() File.Exists(Path.Combine(folder, "mp3 320.enc")) AndAlso form.demarrer.Enabled)
         Assert.Equal("ffmpeg -vn -acodec mp3 -b:a 320k " & vbCrLf & vbCrLf & ".mp3", File.ReadAllText(Path.Combine(folder, "mp3 320.enc")))
         Assert.False(File.Exists(Path.Combine(sources, "a.mp3")))
-        form.Hide()
+        form.Close()
         ' A folder and the preset on the command line: the folder's files, those of its
         ' subfolders, and the preset's function and extension; Enter starts it.
-        Dim window = Start("""" & sources & """ """ & Path.Combine(folder, "mp3 320.enc") & """", "GUI Version 9.2", Sub(w) Media.Run("xdotool", "key --window " & w & " Return"))
-        Assert.Equal("mp3", Media.Probe(Path.Combine(sources, "a.mp3"), "stream=codec_name", "a:0"))
-        Assert.Equal("mp3", Media.Probe(Path.Combine(sources, "sub", "b.mp3"), "stream=codec_name", "a:0"))
-        ' A montage project (Projet.enc) on the command line opens the montage window on it.
+        Dim mp3s = {Path.Combine(sources, "a.mp3"), Path.Combine(sources, "sub", "b.mp3")}
+        Start("""" & sources & """ """ & Path.Combine(folder, "mp3 320.enc") & """", "GUI Version 9.2", "Return", Function() mp3s.All(AddressOf File.Exists))
+        Assert.All(mp3s, Sub(mp3) Assert.Equal("mp3", Media.Probe(mp3, "stream=codec_name", "a:0")))
+        ' A montage project (Projet.enc) on the command line opens the montage window on it, in
+        ' place of the main window.
         Dim project = Path.Combine(folder, "Montage")
         Directory.CreateDirectory(project)
         File.WriteAllText(Path.Combine(project, "Projet.enc"), "Source : " & Media.Clip(folder, "clip.mp4") & vbCrLf)
-        Start("""" & Path.Combine(project, "Projet.enc") & """", "Montage", Nothing)
+        Start("""" & Path.Combine(project, "Projet.enc") & """", "^Montage$", Nothing, Function() Windows("GUI Version 9.2") = "")
     End Sub
 
     <Fact>
@@ -80,27 +81,27 @@ Public Class ListTests
         Assert.Equal(dropped, form.dest.Text)
         form.showfolder.PerformClick()
         Raise(form, "OnHelpButtonClicked", New CancelEventArgs())
-        Dim opened = File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).Reverse()
-        Assert.Equal({dropped, "http://www.videotools.example/doc/Documentation%20Shutter%20Encoder.pdf"}, opened)
+        Dim opened = {dropped, "http://www.videotools.example/doc/Documentation%20Shutter%20Encoder.pdf"}
+        Ui.WaitFor(Function() File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).Reverse().SequenceEqual(opened), 10)
     End Sub
 
     <Fact>
     Public Sub PlaylistModePlaysThroughTheListNextAndPrevious()
         Dim folder = Media.NewFolder()
         Dim form = Ui.MainForm()
-        form.ListBox1.Items.AddRange({Media.Tone(folder, "one.wav", 5), Media.Tone(folder, "two.wav", 5), Media.Tone(folder, "three.wav", 1)})
+        form.ListBox1.Items.AddRange({Media.Tone(folder, "a.wav", 5), Media.Tone(folder, "b.wav", 5), Media.Tone(folder, "c.wav", 1)})
         form.Playlist.PerformClick()
         Assert.True(form.PSong.Visible)
         form.PSong.PerformClick()
-        Ui.WaitFor(Function() form.Playing.Text = "one.wav", 20)
-        form.NSong.PerformClick()
-        Ui.WaitFor(Function() form.Playing.Text = "two.wav", 20)
-        form.PrSong.PerformClick()
-        Ui.WaitFor(Function() form.Playing.Text = "one.wav", 20)
-        form.NSong.PerformClick()
-        Ui.WaitFor(Function() form.Playing.Text = "two.wav", 20)
-        form.NSong.PerformClick()
-        Ui.WaitFor(Function() form.Playing.Text = "three.wav", 20)
+        For Each track In {"a.wav", "next", "b.wav", "previous", "a.wav", "next", "b.wav", "next", "c.wav"}
+            If track = "next" Then
+                form.NSong.PerformClick()
+            ElseIf track = "previous" Then
+                form.PrSong.PerformClick()
+            Else
+                Ui.WaitFor(Function() form.Playing.Text = track AndAlso Players(folder).Count = 1, 20)
+            End If
+        Next
         Ui.WaitFor(Function() Not form.BackPlay.IsBusy, 20)
         Assert.Equal("Aucun titre en écoute", form.Playing.Text)
         form.Playlist.PerformClick()
@@ -111,12 +112,12 @@ Public Class ListTests
     Public Sub MediainfoShowsOneTabPerSelectedFile()
         Dim folder = Media.NewFolder()
         Dim form = Ui.MainForm()
-        form.ListBox1.Items.AddRange({Media.Tone(folder, "one.wav"), Media.Clip(folder, "two.mp4"), Media.Tone(folder, "three.wav")})
+        form.ListBox1.Items.AddRange({Media.Tone(folder, "a.wav"), Media.Clip(folder, "b.mp4"), Media.Tone(folder, "c.wav")})
         form.ListBox1.SetSelected(0, True)
         form.ListBox1.SetSelected(1, True)
         form.mediainfo.PerformClick()
         Dim info = My.MyProject.Forms.Form5
-        Assert.Equal({"one.wav", "two.mp4"}, info.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
+        Assert.Equal({"a.wav", "b.mp4"}, info.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
         Assert.Contains("Format                                   : MPEG-4", info.TabControl1.TabPages(1).Controls.OfType(Of TextBox)().Single().Text)
         Assert.Equal(2, info.ProgressBar1.Value)
         Assert.Equal(2, info.ProgressBar1.Maximum)
@@ -236,24 +237,17 @@ Public Class ListTests
     End Function
 
     ' Starts the program (mono FFMPEG.exe) with this command line, waits for its window of this
-    ' title, does what is asked with it, waits for its jobs (and the montage window), then ends it.
-    Private Shared Function Start(arguments As String, title As String, use As Action(Of String)) As String
+    ' title, presses the key (if any) there, waits until done, then ends it.
+    Private Shared Sub Start(arguments As String, title As String, key As String, done As Func(Of Boolean))
         Dim program = Process.Start(New ProcessStartInfo("mono", "FFMPEG.exe " & arguments) With {.UseShellExecute = False})
         Try
-            Dim window As String = ""
-            Ui.WaitFor(Function()
-                           window = Windows(title)
-                           Return window <> ""
-                       End Function, 60)
-            If use IsNot Nothing Then
-                use(window)
-                Ui.WaitFor(Function() Windows("100% -") <> "" OrElse Not Directory.Exists("/proc/" & program.Id), 120)
-            End If
-            Return window
+            Ui.WaitFor(Function() Windows(title) <> "", 60)
+            If key IsNot Nothing Then Media.Run("xdotool", "key --window " & Windows(title) & " " & key)
+            Ui.WaitFor(done, 120)
         Finally
-            If Not program.HasExited Then program.Kill()
+            program.Kill()
         End Try
-    End Function
+    End Sub
 
     Private Shared Function Windows(title As String) As String
         Try
