@@ -167,16 +167,19 @@ Public Class ListTests
     End Sub
 
     ' The next file or folder dialog the program opens is answered with this path and OK (one
-    ' opened with no answer waiting is cancelled).
+    ' opened with no answer waiting is cancelled), until the test's main window is closed.
     Private Shared Sub Answer(path As String)
-        If answerer Is Nothing Then
-            answerer = New Timer With {.Interval = 100}
+        If answerer Is Nothing OrElse CType(answerer.Tag, Form).IsDisposed Then
+            answerer?.Dispose()
+            answers.Clear()
+            answerer = New Timer With {.Interval = 100, .Tag = Ui.MainForm()}
             answerer.Start()
         End If
         answers.Enqueue(path)
     End Sub
 
     Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        If CType(answerer.Tag, Form).IsDisposed Then answerer.Stop() : Return
         Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
         If box Is Nothing OrElse box Is answered Then Return
         answered = box
