@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3 python3-pyftpdlib python3-aiosmtpd"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox icedax python3 python3-pyftpdlib python3-aiosmtpd xdotool"
 
 setup() {
     local missing=""
@@ -62,6 +62,11 @@ net_servers() {
     echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
 }
 
+# No sound card here: SDL's silent output stands in for it, so ffplay plays at its pace.
+no_sound_card() {
+    [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy
+}
+
 display() {
     if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
 }
@@ -69,7 +74,7 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
-        net_servers; use_winpath
+        net_servers; use_winpath; no_sound_card
         status=0
         (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
         cd "$OUT/app"
@@ -79,7 +84,7 @@ case "$1" in
     converter)
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
-        net_servers; use_winpath
+        net_servers; use_winpath; no_sound_card
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;

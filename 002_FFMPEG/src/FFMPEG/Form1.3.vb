@@ -46,7 +46,7 @@ Partial Public Class Form1
                             Dim metadata As String
                             metadata = objReader.ReadToEnd()
                             objReader.Close()
-                            Dim tablig() As String = metadata.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+                            Dim tablig() As String = metadata.Split(New String() {vbCrLf}, StringSplitOptions.None)
                             ComboBox1.Text = tablig(0)
                             If tablig(1) <> Nothing Then
                                 Dim timeraw() As String = tablig(1).Split(":"c)
