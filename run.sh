@@ -21,6 +21,7 @@ build() {
     dotnet build "$ROOT/001_download/src/download.csproj" -nologo -v q -o "$OUT/app"
     dotnet build "$ROOT/002_FFMPEG/src/App.vbproj" -nologo -v q -o "$OUT/app"
     gcc -shared -fPIC -O2 -o "$OUT/winpath.so" "$ROOT/stubs/winpath/winpath.c" -ldl
+    gcc -shared -fPIC -O2 -o "$OUT/xthreads.so" "$ROOT/stubs/xthreads/xthreads.c" -ldl
     cp -r "$ROOT/stubs/tools/." "$OUT/app/"
 }
 
@@ -41,8 +42,9 @@ download_site() {
 
 # The code builds its paths with '\': the preload library maps them in the file calls as Windows
 # would, and MONO_IOMAP lets Mono's own path handling (Path, VB's FileSystem) read them too.
+# xthreads lets the workers' threads draw controls, as Windows does.
 use_winpath() {
-    export LD_PRELOAD="$OUT/winpath.so" MONO_IOMAP=all
+    export LD_PRELOAD="$OUT/winpath.so $OUT/xthreads.so" MONO_IOMAP=all
     export PATH="$ROOT/stubs/desktop:$PATH" DESKTOP_OPEN_LOG="$OUT/desktop-open.log"
     # The regional settings of the French Windows the code was written for (decimal comma).
     export LANG=fr_FR.UTF-8
