@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3 python3-pyftpdlib python3-aiosmtpd xdotool"
 
 setup() {
     local missing=""
@@ -21,6 +21,7 @@ build() {
     dotnet build "$ROOT/001_download/src/download.csproj" -nologo -v q -o "$OUT/app"
     dotnet build "$ROOT/002_FFMPEG/src/App.vbproj" -nologo -v q -o "$OUT/app"
     gcc -shared -fPIC -O2 -o "$OUT/winpath.so" "$ROOT/stubs/winpath/winpath.c" -ldl
+    gcc -shared -fPIC -O2 -o "$OUT/xthreads.so" "$ROOT/stubs/xthreads/xthreads.c" -ldl
     cp -r "$ROOT/stubs/tools/." "$OUT/app/"
 }
 
@@ -48,11 +49,31 @@ disc() {
 
 # The code builds its paths with '\': the preload library maps them in the file calls as Windows
 # would, and MONO_IOMAP lets Mono's own path handling (Path, VB's FileSystem) read them too.
+# xthreads lets the workers' threads draw controls, as Windows does.
 use_winpath() {
-    export LD_PRELOAD="$OUT/winpath.so" MONO_IOMAP=all
+    export LD_PRELOAD="$OUT/winpath.so $OUT/xthreads.so" MONO_IOMAP=all
     export PATH="$ROOT/stubs/desktop:$PATH" DESKTOP_OPEN_LOG="$OUT/desktop-open.log"
     # The regional settings of the French Windows the code was written for (decimal comma).
     export LANG=fr_FR.UTF-8
+}
+
+# Network stand-ins (stubs/net): the code's host names point here (/etc/hosts), the stand-in CA is
+# trusted, and the FTP, SMTP and web servers listen on 127.0.0.1 until this script ends. The
+# desktop (where web videos and updates land) is run/Desktop.
+net_servers() {
+    grep -qw smtp.gmail.com /etc/hosts || echo "127.0.0.1 ftp.updates.example downloads.example smtp.gmail.com" >> /etc/hosts
+    "$ROOT/stubs/net/ca.sh" "$OUT/net"
+    export NET_STUBS="$OUT/net" XDG_DESKTOP_DIR="$OUT/Desktop"
+    mkdir -p "$XDG_DESKTOP_DIR"; rm -f "$OUT/net/ready"
+    /usr/bin/python3 "$ROOT/stubs/net/servers.py" "$OUT/net" "$OUT/app/FFMPEG.exe" > "$OUT/net/servers.log" 2>&1 &
+    trap "kill $! 2>/dev/null" EXIT
+    for i in $(seq 100); do [ -f "$OUT/net/ready" ] && return; sleep 0.1; done
+    echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
+}
+
+# No sound card here: SDL's silent output stands in for it, so ffplay plays at its pace.
+no_sound_card() {
+    [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy
 }
 
 display() {
@@ -62,8 +83,7 @@ display() {
 case "$1" in
     test)
         setup; build; build_tests
-        disc
-        use_winpath
+        disc; net_servers; use_winpath; no_sound_card
         status=0
         (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
         cd "$OUT/app"
@@ -74,7 +94,7 @@ case "$1" in
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
         disc; [ -d "$OUT/app/D:" ] || cp -r "$OUT/disc" "$OUT/app/D:"
-        use_winpath
+        net_servers; use_winpath; no_sound_card
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;
