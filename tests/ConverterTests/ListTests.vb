@@ -245,6 +245,9 @@ Public Class ListTests
         Dim program = Process.Start(New ProcessStartInfo("mono", "FFMPEG.exe " & arguments) With {.UseShellExecute = False})
         Try
             Ui.WaitFor(Function() Windows(title) <> "", 60)
+            ' The window's timer puts the preset's extension in place on its first ticks.
+            Dim shown = Stopwatch.StartNew()
+            Ui.WaitFor(Function() shown.Elapsed.TotalSeconds > 3)
             If key IsNot Nothing Then Media.Run("xdotool", "key --window " & Windows(title) & " " & key)
             Ui.WaitFor(done, 120)
         Finally
