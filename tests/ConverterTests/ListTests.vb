@@ -6,6 +6,9 @@ Imports System.Reflection
 
 Public Class ListTests
 
+    Private Shared ReadOnly answers As New Queue(Of String)
+    Private Shared WithEvents answerer As Timer
+    Private Shared answered As Form
 
     <Fact>
     Public Sub FileListTakesBrowsedAndDroppedFilesDeletesPlaysAndClears()
@@ -16,7 +19,7 @@ Public Class ListTests
         Directory.CreateDirectory(deep)
         Dim two = Media.Tone(dropped, "two.wav"), three = Media.Tone(Path.GetDirectoryName(deep), "three.wav"), four = Media.Tone(deep, "four.wav")
         Dim form = Ui.MainForm()
-        Ui.AnswerDialog(one)
+        Answer(one)
         form.parcourir.PerformClick()
         Raise(form.ListBox1, "OnDragDrop", Drop(dropped))
         Assert.Equal({four, three, two, one}, Items(form))
@@ -40,7 +43,7 @@ Public Class ListTests
         form.ListBox1.Items.Add(Path.Combine(sources, "a.wav"))
         form.ComboBox1.Text = "MP3"
         form.ListBox1.Focus()
-        Ui.AnswerDialog(Path.Combine(folder, "mp3 320"))
+        Answer(Path.Combine(folder, "mp3 320"))
         Media.Run("xdotool", "key --window " & form.Handle.ToString() & " ctrl+s")
         Ui.WaitFor(Function() File.Exists(Path.Combine(folder, "mp3 320.enc")) AndAlso form.demarrer.Enabled)
         Assert.Equal("ffmpeg -vn -acodec mp3 -b:a 320k " & vbCrLf & vbCrLf & ".mp3", File.ReadAllText(Path.Combine(folder, "mp3 320.enc")))
@@ -63,7 +66,7 @@ Public Class ListTests
     Public Sub DestinationIsChosenDroppedKeptAndOpened()
         Dim folder = Media.NewFolder(), chosen = Media.NewFolder(), dropped = Media.NewFolder()
         Dim form = Ui.MainForm()
-        Ui.AnswerDialog(chosen)
+        Answer(chosen)
         form.CheckBox3.Checked = True
         Assert.Equal(chosen, form.dest.Text)
         form.ListBox1.Items.Add(Media.Tone(folder, "one.wav"))
@@ -79,8 +82,7 @@ Public Class ListTests
         form.showfolder.PerformClick()
         Raise(form, "OnHelpButtonClicked", New CancelEventArgs())
         Dim opened = {dropped, "http://www.videotools.example/doc/Documentation%20Shutter%20Encoder.pdf"}
-        ' Each is opened by its own opener process, so the two lines may come in either order.
-        Ui.WaitFor(Function() File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).OrderBy(Function(l) l).SequenceEqual(opened.OrderBy(Function(l) l)), 10)
+        Ui.WaitFor(Function() File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).Reverse().SequenceEqual(opened), 10)
     End Sub
 
     <Fact>
@@ -130,7 +132,7 @@ Public Class ListTests
         form.ListBox1.SetSelected(1, True)
         Raise(form.info, "OnOpening", New CancelEventArgs())
         Assert.False(form.UNZIP.Available)
-        Ui.AnswerDialog(Path.Combine(folder, "both"))
+        Answer(Path.Combine(folder, "both"))
         form.ZIP.PerformClick()
         Ui.WaitFor(Function() form.demarrer.Enabled)
         Assert.Equal("Compression ZIP terminée !", form.boxencode.Text)
@@ -140,7 +142,7 @@ Public Class ListTests
         form.ListBox1.SetSelected(0, True)
         Raise(form.info, "OnOpening", New CancelEventArgs())
         Assert.True(form.UNZIP.Available)
-        Ui.AnswerDialog(unpacked)
+        Answer(unpacked)
         form.UNZIP.PerformClick()
         Ui.WaitFor(Function() form.demarrer.Enabled)
         Assert.Equal("Décompression terminée !", form.boxencode.Text)
@@ -157,6 +159,51 @@ Public Class ListTests
 
     Private Shared Function Drop(path As String) As DragEventArgs
         Return New DragEventArgs(New DataObject(DataFormats.FileDrop, {path}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+    End Function
+
+    ' Raises a control's event (a protected On... method) as the toolkit would.
+    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+    End Sub
+
+    ' The next file or folder dialog the program opens is answered with this path and OK (one
+    ' opened with no answer waiting is cancelled), until the test's main window is closed.
+    Private Shared Sub Answer(path As String)
+        If answerer Is Nothing OrElse CType(answerer.Tag, Form).IsDisposed Then
+            answerer?.Dispose()
+            answers.Clear()
+            answerer = New Timer With {.Interval = 100, .Tag = Ui.MainForm()}
+            answerer.Start()
+        End If
+        answers.Enqueue(path)
+    End Sub
+
+    Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        If CType(answerer.Tag, Form).IsDisposed Then answerer.Stop() : Return
+        Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+        If box Is Nothing OrElse box Is answered Then Return
+        answered = box
+        Dim dialog = Field(box, "owner")
+        Dim answer = If(answers.Count > 0, answers.Dequeue(), Nothing)
+        box.BeginInvoke(Sub()
+                            If answer Is Nothing Then
+                                box.DialogResult = DialogResult.Cancel
+                            ElseIf TypeOf dialog Is FolderBrowserDialog Then
+                                CType(dialog, FolderBrowserDialog).SelectedPath = answer
+                                CType(Field(dialog, "okButton"), Button).PerformClick()
+                            Else
+                                CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = answer
+                                CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+                            End If
+                        End Sub)
+    End Sub
+
+    Private Shared Function Field(owner As Object, name As String) As Object
+        Dim type = owner.GetType()
+        Do Until type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic) IsNot Nothing OrElse type.BaseType Is Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(owner)
     End Function
 
     ' Runs what starts the player and closes the player (ffplay) once it has played a second on a
