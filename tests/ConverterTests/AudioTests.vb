@@ -16,6 +16,28 @@ Public Class AudioTests
         Return f
     End Function
 
+    ' Answers the next save dialog with the given name, as a user typing it and clicking Save.
+    Private Shared Sub SaveAs(file As String)
+        Dim clock As New Timer With {.Interval = 100}
+        AddHandler clock.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm")
+                                   If box Is Nothing Then Return
+                                   clock.Stop()
+                                   Dim owner = Field(box, "owner")
+                                   CType(Field(owner, "fileNameComboBox"), ComboBox).Text = file
+                                   CType(Field(owner, "openSaveButton"), Button).PerformClick()
+                               End Sub
+        clock.Start()
+    End Sub
+
+    Private Shared Function Field(o As Object, name As String) As Object
+        Dim t = o.GetType()
+        Do Until t.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) IsNot Nothing
+            t = t.BaseType
+        Loop
+        Return t.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(o)
+    End Function
+
     ' The command line of the player started on the file ("" while there is none).
     Private Shared Function Player(file As String) As String
         Try
@@ -45,7 +67,7 @@ Public Class AudioTests
     Public Sub BoutABoutJoinsTheFilesUnderTheChosenName()
         Dim folder = Media.NewFolder()
         Dim f = Form("Bout à Bout", Media.Clip(folder, "a.mp4"), Media.Clip(folder, "b.mp4"))
-        Ui.AnswerDialog(Path.Combine(folder, "joined"))
+        SaveAs(Path.Combine(folder, "joined"))
         Run(f)
         Assert.Equal(4.0, Double.Parse(Media.Probe(Path.Combine(folder, "joined.mp4"), "format=duration"), Globalization.CultureInfo.InvariantCulture), 0)
         Assert.Equal("2", f.fencode.Text)

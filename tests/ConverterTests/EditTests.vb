@@ -105,7 +105,7 @@ Public Class EditTests
         Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
         Assert.Equal({"00:00:00:01 4 sec", "00:00:04:00 8 sec"}, Rows(board))
         Dim saved = Path.Combine(folder, "plans")
-        Ui.AnswerDialog(saved)
+        Answer(saved)
         board.save.PerformClick()
         Assert.Contains("001  AY       AA/V  C        00:00:00:01 00:00:04:00 00:00:00:01 00:00:04:00", File.ReadAllText(Path.Combine(saved, "plans.edl")))
         Assert.Equal({"Plan : 1  Timecode : 00:00:00:01  Durée : 4 sec", "Plan : 2  Timecode : 00:00:04:00  Durée : 8 sec"}, File.ReadAllLines(Path.Combine(saved, "script.txt")))
@@ -137,7 +137,7 @@ Public Class EditTests
         form.CheckBox2.Checked = False
         form.ListBox1.Items.AddRange({Media.Clip(folder, "a.mov", 1), Media.Clip(folder, "b.mov", 2), Media.Tone(folder, "music.wav", 3)})
         form.ComboBox1.Text = "Montage"
-        Ui.AnswerDialog(folder)
+        Answer(folder)
         form.demarrer.PerformClick()
         Dim edit = My.MyProject.Forms.Montage
         Ui.WaitFor(Function() edit.liste.Visible)
@@ -174,5 +174,40 @@ Public Class EditTests
         Assert.InRange(Val(Media.Probe(export, "format=duration")), 3, 3.1)
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Export non compressé terminé"))
     End Sub
+
+    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+    End Sub
+
+    ' The next file or folder dialog is answered with this path and its OK button, as a user would.
+    Private Shared WithEvents answerer As Timer
+    Private Shared ReadOnly answers As New Queue(Of String)
+
+    Private Shared Sub Answer(path As String)
+        If answerer Is Nothing Then answerer = New Timer With {.Interval = 100} : answerer.Start()
+        answers.Enqueue(path)
+    End Sub
+
+    Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
+        If box Is Nothing OrElse answers.Count = 0 Then Return
+        Dim dialog = Field(box, "owner")
+        Dim answer = answers.Dequeue()
+        If TypeOf dialog Is FolderBrowserDialog Then
+            CType(dialog, FolderBrowserDialog).SelectedPath = answer
+            CType(Field(dialog, "okButton"), Button).PerformClick()
+        Else
+            CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = answer
+            CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+        End If
+    End Sub
+
+    Private Shared Function Field(owner As Object, name As String) As Object
+        Dim type = owner.GetType()
+        Do Until type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) IsNot Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(owner)
+    End Function
 
 End Class
