@@ -82,7 +82,8 @@ Public Class ListTests
         form.showfolder.PerformClick()
         Raise(form, "OnHelpButtonClicked", New CancelEventArgs())
         Dim opened = {dropped, "http://www.videotools.example/doc/Documentation%20Shutter%20Encoder.pdf"}
-        Ui.WaitFor(Function() File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).Reverse().SequenceEqual(opened), 10)
+        ' Each is opened by its own opener process, so the two lines may come in either order.
+        Ui.WaitFor(Function() File.ReadAllLines(Environment.GetEnvironmentVariable("DESKTOP_OPEN_LOG")).Reverse().Take(2).OrderBy(Function(l) l).SequenceEqual(opened.OrderBy(Function(l) l)), 10)
     End Sub
 
     <Fact>
