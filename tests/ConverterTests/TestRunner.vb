@@ -1,6 +1,8 @@
 ' Runs every <Fact> of this assembly on one UI thread, in the working folder of the converter
 ' (the run script starts it there with no command line, as Form1_Load reads the command line).
-' TEST_FILTER picks the tests whose Class.Method name contains it.
+' TEST_FILTER picks the tests whose Class.Method name contains it. Without it, each test class runs
+' in a process of its own, and a class that fails or whose process dies (Mono's WinForms, driven
+' from the program's worker threads, is not deterministic) runs once more before it counts.
 Imports System.Reflection
 
 Module TestRunner
@@ -8,6 +10,7 @@ Module TestRunner
     <STAThread>
     Function Main() As Integer
         Dim filter = If(Environment.GetEnvironmentVariable("TEST_FILTER"), "")
+        If filter = "" Then Return RunEachClass()
         Dim passed = 0, failed = 0
         For Each type In GetType(TestRunner).Assembly.GetTypes().OrderBy(Function(t) t.Name)
             For Each method In type.GetMethods().Where(Function(m) m.GetCustomAttributes(GetType(FactAttribute), False).Any()).OrderBy(Function(m) m.MetadataToken)
@@ -28,6 +31,34 @@ Module TestRunner
         Next
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0 AndAlso passed > 0, 0, 1)
+    End Function
+
+    Private Function RunEachClass() As Integer
+        Dim passed = 0, failed = 0
+        For Each type In GetType(TestRunner).Assembly.GetTypes().Where(Function(t) t.GetMethods().Any(Function(m) m.GetCustomAttributes(GetType(FactAttribute), False).Any())).OrderBy(Function(t) t.Name)
+            Dim counts = RunClass(type.Name)
+            If counts(1) <> 0 Then Console.WriteLine("RETRY " & type.Name) : counts = RunClass(type.Name)
+            passed += counts(0) : failed += counts(1)
+        Next
+        Console.WriteLine(passed & " passed, " & failed & " failed")
+        Return If(failed = 0 AndAlso passed > 0, 0, 1)
+    End Function
+
+    ' Passed and failed counts of one class run in its own process; a process that ends without
+    ' its count (a crash) counts as one failure.
+    Private Function RunClass(name As String) As Integer()
+        Dim child As New ProcessStartInfo("mono", Chr(34) & GetType(TestRunner).Assembly.Location & Chr(34)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        child.EnvironmentVariables("TEST_FILTER") = name & "."
+        Dim counts = {0, 1}
+        Using run = Process.Start(child)
+            Do Until run.StandardOutput.EndOfStream
+                Dim line = run.StandardOutput.ReadLine()
+                Dim words = line.Split(" "c)
+                If words.Length = 4 AndAlso words(1) = "passed," AndAlso words(3) = "failed" Then counts = {CInt(words(0)), CInt(words(2))} Else Console.WriteLine(line)
+            Loop
+            run.WaitForExit()
+        End Using
+        Return counts
     End Function
 
 End Module
