@@ -32,12 +32,20 @@ build_tests() {
 
 # The tools download site (stand-in, reached through the proxy setting) and the processor name
 # that the installer reads from the registry, as the host would hold it.
+# The converter's own hosts (the network stand-ins below) are reached directly.
 download_site() {
     "$ROOT/stubs/download-site/cpu-registry.sh"
     python3 "$ROOT/stubs/download-site/server.py" 8765 > "$OUT/download-site.log" 2>&1 &
-    SITE_PID=$!
-    trap 'kill $SITE_PID 2>/dev/null' EXIT
-    export http_proxy=http://127.0.0.1:8765
+    STANDINS="$STANDINS $!"
+    trap 'kill $STANDINS 2>/dev/null' EXIT
+    export http_proxy=http://127.0.0.1:8765 no_proxy=127.0.0.1,localhost,ftp.updates.example,downloads.example,smtp.gmail.com
+}
+
+# The installer as it is shipped: download.exe with its .config and the libraries it loads its
+# resources with, alone in run/installer.
+installer_folder() {
+    rm -rf "$OUT/installer"; mkdir -p "$OUT/installer"
+    cp "$OUT/app/download.exe" "$OUT/app/download.exe.config" "$OUT"/app/System.*.dll "$OUT/installer/"
 }
 
 # The stand-in disc (stubs/disc/disc.sh), made once, for the stand-in drive: the folder "D:" beside
@@ -66,14 +74,16 @@ net_servers() {
     export NET_STUBS="$OUT/net" XDG_DESKTOP_DIR="$OUT/Desktop"
     mkdir -p "$XDG_DESKTOP_DIR"; rm -f "$OUT/net/ready"
     /usr/bin/python3 "$ROOT/stubs/net/servers.py" "$OUT/net" "$OUT/app/FFMPEG.exe" > "$OUT/net/servers.log" 2>&1 &
-    trap "kill $! 2>/dev/null" EXIT
+    STANDINS="$STANDINS $!"
+    trap 'kill $STANDINS 2>/dev/null' EXIT
     for i in $(seq 100); do [ -f "$OUT/net/ready" ] && return; sleep 0.1; done
     echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
 }
 
-# No sound card here: SDL's silent output stands in for it, so ffplay plays at its pace.
+# No sound card here: SDL's silent output stands in for it, so ffplay plays at its pace, and ALSA's
+# null device (stubs/sound) for the program's own sounds.
 no_sound_card() {
-    [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy
+    [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy ALSA_CONFIG_PATH="$ROOT/stubs/sound/asound.conf"
 }
 
 display() {
@@ -82,8 +92,8 @@ display() {
 
 case "$1" in
     test)
-        setup; build; build_tests
-        disc; net_servers; use_winpath; no_sound_card
+        setup; build; build_tests; installer_folder
+        disc; net_servers; download_site; use_winpath; no_sound_card
         status=0
         (cd "$OUT/download-tests" && display mono xunit.console.exe DownloadTests.dll) || status=1
         cd "$OUT/app"
@@ -94,14 +104,13 @@ case "$1" in
         shift
         [ -f "$OUT/app/FFMPEG.exe" ] || { setup; build; }
         disc; [ -d "$OUT/app/D:" ] || cp -r "$OUT/disc" "$OUT/app/D:"
-        net_servers; use_winpath; no_sound_card
+        net_servers; download_site; use_winpath; no_sound_card
         cd "$OUT/app"
         display mono FFMPEG.exe "$@"
         ;;
     installer)
         [ -f "$OUT/app/download.exe" ] || { setup; build; }
-        rm -rf "$OUT/installer"; mkdir -p "$OUT/installer"
-        cp "$OUT/app/download.exe" "$OUT/installer/"
+        installer_folder
         download_site
         use_winpath
         cd "$OUT/installer"

@@ -49,10 +49,11 @@ Public Class ListTests
         Assert.Equal("ffmpeg -vn -acodec mp3 -b:a 320k " & vbCrLf & vbCrLf & ".mp3", File.ReadAllText(Path.Combine(folder, "mp3 320.enc")))
         Assert.False(File.Exists(Path.Combine(sources, "a.mp3")))
         form.Close()
-        ' A folder and the preset on the command line: the folder's files, those of its
-        ' subfolders, and the preset's function and extension; Enter starts it.
-        Dim mp3s = {Path.Combine(sources, "a.mp3"), Path.Combine(sources, "sub", "b.mp3")}
-        Start("""" & sources & """ """ & Path.Combine(folder, "mp3 320.enc") & """", "GUI Version 9.2", "Return", Function() mp3s.All(AddressOf File.Exists))
+        ' A folder, two files and the preset on the command line: the folder's files, those of its
+        ' subfolders, the files, and the preset's function and extension; Enter starts it.
+        Dim plain = Media.NewFolder()
+        Dim mp3s = {Path.Combine(sources, "a.mp3"), Path.Combine(sources, "sub", "b.mp3"), Path.ChangeExtension(Media.Tone(plain, "c.wav"), ".mp3"), Path.ChangeExtension(Media.Tone(plain, "d.wav"), ".mp3")}
+        Start("""" & sources & """ " & Path.Combine(plain, "c.wav") & " " & Path.Combine(plain, "d.wav") & " """ & Path.Combine(folder, "mp3 320.enc") & """", "GUI Version 9.2", "Return", Function() mp3s.All(AddressOf File.Exists))
         Assert.All(mp3s, Sub(mp3) Assert.Equal("mp3", Media.Probe(mp3, "stream=codec_name", "a:0")))
         ' A montage project (Projet.enc) on the command line opens the montage window on it, in
         ' place of the main window.
@@ -256,7 +257,7 @@ Public Class ListTests
         End Try
     End Sub
 
-    Private Shared Function Windows(title As String) As String
+    Friend Shared Function Windows(title As String) As String
         Try
             Return Media.Run("xdotool", "search --onlyvisible --name """ & title & """").Split(ControlChars.Lf)(0)
         Catch
