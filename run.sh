@@ -86,8 +86,9 @@ no_sound_card() {
     [ -d /dev/snd ] || export SDL_AUDIODRIVER=dummy ALSA_CONFIG_PATH="$ROOT/stubs/sound/asound.conf"
 }
 
+# The screen has room for the program's widest window (Montage).
 display() {
-    if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
+    if [ -n "$DISPLAY" ]; then "$@"; else xvfb-run -a -s "-screen 0 1920x1200x24" "$@"; fi
 }
 
 case "$1" in

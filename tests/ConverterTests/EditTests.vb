@@ -175,6 +175,26 @@ Public Class EditTests
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Export non compressé terminé"))
     End Sub
 
+    ' Cancel at Montage's work-folder prompt: no montage window, the main window back for a job.
+    <Fact>
+    Public Sub MontageCancelledAtItsFolderLeavesTheMainWindow()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.Add(Media.Tone(folder, "a.wav"))
+        form.ComboBox1.Text = "Montage"
+        Answer(Nothing)
+        form.demarrer.PerformClick()
+        Ui.WaitFor(Function() answers.Count = 0)
+        Dim settled = Stopwatch.StartNew()
+        Ui.WaitFor(Function() settled.Elapsed.TotalSeconds > 2)
+        Assert.True(form.Visible)
+        Assert.False(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "Montage" AndAlso f.Visible))
+        form.ComboBox1.Text = "MP3"
+        form.demarrer.PerformClick()
+        Ui.WaitFor(Function() File.Exists(Path.Combine(folder, "a.mp3")) AndAlso form.demarrer.Enabled)
+    End Sub
+
     Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
         target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
     End Sub
@@ -193,7 +213,9 @@ Public Class EditTests
         If box Is Nothing OrElse answers.Count = 0 Then Return
         Dim dialog = Field(box, "owner")
         Dim answer = answers.Dequeue()
-        If TypeOf dialog Is FolderBrowserDialog Then
+        If answer Is Nothing Then
+            box.DialogResult = DialogResult.Cancel
+        ElseIf TypeOf dialog Is FolderBrowserDialog Then
             CType(dialog, FolderBrowserDialog).SelectedPath = answer
             CType(Field(dialog, "okButton"), Button).PerformClick()
         Else

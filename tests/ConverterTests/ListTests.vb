@@ -78,6 +78,8 @@ Public Class ListTests
         Assert.True(File.Exists(Path.Combine(chosen, "one.mp3")))
         Assert.Equal(chosen, form.dest.Text)
         Assert.True(form.CheckBox3.Checked)
+        Raise(form.dest, "OnDragDrop", Drop(Path.Combine(folder, "one.wav")))
+        Assert.Equal(folder, form.dest.Text)
         Raise(form.dest, "OnDragDrop", Drop(dropped))
         Assert.Equal(dropped, form.dest.Text)
         form.showfolder.PerformClick()
@@ -257,12 +259,17 @@ Public Class ListTests
         End Try
     End Sub
 
+    ' The first visible window of this title, or "" when there is none. xdotool ends on an X error
+    ' when a window goes while it reads it: it is asked again.
     Friend Shared Function Windows(title As String) As String
-        Try
-            Return Media.Run("xdotool", "search --onlyvisible --name """ & title & """").Split(ControlChars.Lf)(0)
-        Catch
-            Return ""
-        End Try
+        Do
+            Try
+                Return Media.Run("xdotool", "search --onlyvisible --name """ & title & """").Split(ControlChars.Lf)(0)
+            Catch ex As Exception When ex.Message.Contains("X Error")
+            Catch
+                Return ""
+            End Try
+        Loop
     End Function
 
 End Class

@@ -232,7 +232,7 @@ Partial Public Class Form1
             ' A path with an extension is taken as a file and its folder is used. With several
             ' items dropped, the last one wins.
             If System.IO.Path.GetExtension(fichier) <> Nothing Then
-                dest.Text = fichier.Substring(0, fichier.LastIndexOf("\"))
+                dest.Text = System.IO.Path.GetDirectoryName(fichier)
             Else
                 dest.Text = fichier
             End If

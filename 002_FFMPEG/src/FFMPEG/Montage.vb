@@ -126,7 +126,7 @@ Public Class Montage
         End If
     End Sub
     Private Sub Montage_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        Form1.Hide()
+        If Visible Then BeginInvoke(New MethodInvoker(AddressOf Form1.Hide))
     End Sub
 
     Private Sub Generate_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Generate.DoWork
