@@ -314,7 +314,7 @@ Partial Public Class Form1
 
             Dim finalfolder As String = dest.Text
             destinationpath = finalfolder
-            webnameext = finalfolder & webname.Replace(Chr(34), "")
+            webnameext = finalfolder & "\" & webname.Replace(Chr(34), "")
 
             Dim webnamesrt As String = webname.Replace(Chr(34), "")
             Dim mydirectory As New IO.DirectoryInfo(finalfolder)

@@ -179,7 +179,10 @@ Public Class StoryBoardForm
                 ' Resuming on cancel makes sure no thread of Form1.objProcess is left suspended
                 ' from a tick that failed between suspend and resume. This runs on every tick
                 ' while cancelled is True.
-                ResumeProcess(Form1.objProcess)
+                Try
+                    ResumeProcess(Form1.objProcess)
+                Catch
+                End Try
 
 
             End If
