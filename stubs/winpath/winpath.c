@@ -10,6 +10,8 @@
  * xdg-open fallback is never reached (it keeps the first try's FALSE). So, in Mono, a name that
  * its program check (access R_OK, access X_OK, stat; then access X_OK, stat) finds no program is
  * shown as one, and exec of it runs "xdg-open name" (xdg-open found on PATH) instead.
+ * A folder is listed by name, as Windows lists it (NTFS keeps its entries in that order; Linux
+ * gives them in no order): the entries are read whole at the first read and handed out sorted.
  * Build: gcc -shared -fPIC -O2 -o winpath.so winpath.c -ldl
  * Use:   LD_PRELOAD=/full/path/winpath.so mono FFMPEG.exe
  */
@@ -19,6 +21,7 @@
 #include <errno.h>
 #include <fcntl.h>
 #include <limits.h>
+#include <pthread.h>
 #include <spawn.h>
 #include <stdarg.h>
 #include <stdio.h>
@@ -47,7 +50,7 @@ char *__realpath_chk(const char *, char *, size_t);
     X(renameat) X(link) X(symlink) X(readlink) X(opendir) X(chdir) X(realpath) X(__realpath_chk) \
     X(truncate) X(truncate64) X(utime) X(utimes) X(utimensat) X(chmod) X(chown) X(lchown) \
     X(statfs) X(statvfs) X(mkstemp) X(mkstemp64) X(execve) X(execv) X(execvp) X(posix_spawn) \
-    X(posix_spawnp) X(execvpe)
+    X(posix_spawnp) X(execvpe) X(readdir64) X(closedir) X(rewinddir)
 #define PTR(n) static __typeof__(n) *r_##n;
 ALL(PTR)
 #define R(n) ({ if (!r_##n) r_##n = dlsym(RTLD_NEXT, #n); r_##n; })
@@ -202,3 +205,53 @@ int mkdir(const char *p, mode_t m)
         if (*s == '/' && s[-1] != '/') { *s = 0; R(mkdir)(b, m); *s = '/'; }
     return R(mkdir)(b, m);
 }
+
+/* The sorted entries of each open folder, made at its first read, dropped when it is closed. */
+struct listing { DIR *d; struct dirent64 *e; size_t n, i; struct listing *next; };
+static struct listing *listings;
+static pthread_mutex_t listings_lock = PTHREAD_MUTEX_INITIALIZER;
+
+static int by_name(const void *a, const void *b)
+{ return strcasecmp(((const struct dirent64 *)a)->d_name, ((const struct dirent64 *)b)->d_name); }
+
+static struct listing *drop(DIR *d)
+{
+    struct listing **l, *f = NULL;
+    pthread_mutex_lock(&listings_lock);
+    for (l = &listings; *l; l = &(*l)->next)
+        if ((*l)->d == d) { f = *l; *l = f->next; break; }
+    pthread_mutex_unlock(&listings_lock);
+    if (f) free(f->e);
+    free(f);
+    return NULL;
+}
+
+struct dirent64 *readdir64(DIR *d)
+{
+    struct listing *l;
+    struct dirent64 *x;
+    pthread_mutex_lock(&listings_lock);
+    for (l = listings; l && l->d != d; l = l->next) ;
+    pthread_mutex_unlock(&listings_lock);
+    if (!l) {
+        l = calloc(1, sizeof *l);
+        l->d = d;
+        while ((x = R(readdir64)(d))) {
+            if (!(l->n & (l->n + 1))) l->e = realloc(l->e, (2 * l->n + 1) * sizeof *l->e);
+            memcpy(&l->e[l->n++], x, sizeof *x);
+        }
+        qsort(l->e, l->n, sizeof *l->e, by_name);
+        pthread_mutex_lock(&listings_lock);
+        l->next = listings;
+        listings = l;
+        pthread_mutex_unlock(&listings_lock);
+    }
+    return l->i < l->n ? &l->e[l->i++] : NULL;
+}
+struct dirent *readdir(DIR *d) { return (struct dirent *)readdir64(d); }
+int readdir64_r(DIR *d, struct dirent64 *e, struct dirent64 **r)
+{ struct dirent64 *x = readdir64(d); *r = x ? memcpy(e, x, sizeof *x) : NULL; return 0; }
+int readdir_r(DIR *d, struct dirent *e, struct dirent **r)
+{ struct dirent64 *x = readdir64(d); *r = x ? memcpy(e, x, sizeof *x) : NULL; return 0; }
+void rewinddir(DIR *d) { drop(d); R(rewinddir)(d); }
+int closedir(DIR *d) { drop(d); return R(closedir)(d); }

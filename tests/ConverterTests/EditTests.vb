@@ -97,20 +97,24 @@ Public Class EditTests
         form.ComboBox1.Text = "StoryBoard"
         form.demarrer.PerformClick()
         Dim board = My.MyProject.Forms.StoryBoardForm
-        Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
-        Assert.Equal({"00:00:00:01 4 sec", "00:00:04:00 4 sec", "00:00:08:00 4 sec"}, Rows(board))
-        Assert.Equal(3, board.ImageList1.Images.Count)
-        board.tolerance.Value = 40
-        board.Analyse.PerformClick()
-        Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
-        Assert.Equal({"00:00:00:01 4 sec", "00:00:04:00 8 sec"}, Rows(board))
+        Dim expected = {"00:00:00:01 2 sec", "00:00:02:00 3 sec", "00:00:05:00 2 sec", "00:00:07:00 3 sec"}
+        Dim colours = {"RGB", "B", "RG", "R"}
+        For analysis = 1 To 2 ' the second by "Nouvelle Analyse"
+            If analysis = 2 Then board.Analyse.PerformClick()
+            Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
+            Assert.Equal(expected, Rows(board))
+            Assert.Equal(colours, board.ListView1.Items.Cast(Of ListViewItem)().Select(Function(r) Colour(board.ImageList1.Images(r.ImageKey))))
+        Next
         Dim saved = Path.Combine(folder, "plans")
         Answer(saved)
         board.save.PerformClick()
-        Assert.Contains("001  AY       AA/V  C        00:00:00:01 00:00:04:00 00:00:00:01 00:00:04:00", File.ReadAllText(Path.Combine(saved, "plans.edl")))
-        Assert.Equal({"Plan : 1  Timecode : 00:00:00:01  Durée : 4 sec", "Plan : 2  Timecode : 00:00:04:00  Durée : 8 sec"}, File.ReadAllLines(Path.Combine(saved, "script.txt")))
-        Assert.Equal({"1.bmp", "2.bmp"}, Directory.GetFiles(Path.Combine(saved, "Vignettes")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Contains("003  AY       AA/V  C        00:00:05:00 00:00:07:00 00:00:05:00 00:00:07:00", File.ReadAllText(Path.Combine(saved, "plans.edl")))
+        Assert.Equal("Plan : 4  Timecode : 00:00:07:00  Durée : 3 sec", File.ReadAllLines(Path.Combine(saved, "script.txt")).Last())
+        Assert.Equal(colours, Enumerable.Range(1, 4).Select(Function(n) Colour(Drawing.Image.FromFile(Path.Combine(saved, "Vignettes", n & ".bmp")))))
         Assert.Equal("Analyse terminée !", form.boxencode.Text)
+        Dim settled = Stopwatch.StartNew()
+        Ui.WaitFor(Function() settled.Elapsed.TotalSeconds > 1)
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Veuillez recommencer"))
         board.Close()
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub
@@ -119,11 +123,16 @@ Public Class EditTests
         Return board.ListView1.Items.Cast(Of ListViewItem)().Select(Function(r) r.SubItems(2).Text & " " & r.SubItems(3).Text).ToArray()
     End Function
 
-    ' Three shots of four seconds (test picture, colour bars, red), large enough pictures that the
-    ' analysis takes a moment between shots: the window picks up each shot on its timer.
+    ' The channels (R, G, B) that are bright in the middle of a thumbnail.
+    Private Shared Function Colour(picture As Drawing.Image) As String
+        Dim p = New Drawing.Bitmap(picture).GetPixel(picture.Width \ 2, picture.Height \ 2)
+        Return If(p.R > 128, "R", "") & If(p.G > 128, "G", "") & If(p.B > 128, "B", "")
+    End Function
+
+    ' Four plain shots at 0, 2, 5 and 7 seconds (white, blue, yellow, red), 640x360.
     Private Shared Function Shots(folder As String) As String
         Dim file = Path.Combine(folder, "shots.mp4")
-        Media.Run("ffmpeg", "-v error -y -f lavfi -i testsrc=d=4:s=1920x1080:r=25 -f lavfi -i smptebars=d=4:s=1920x1080:r=25 -f lavfi -i color=red:d=4:s=1920x1080:r=25 -filter_complex concat=n=3:v=1:a=0 -pix_fmt yuv420p """ & file & """")
+        Media.Run("ffmpeg", "-v error -y -f lavfi -i color=white:d=2:s=640x360:r=25 -f lavfi -i color=blue:d=3:s=640x360:r=25 -f lavfi -i color=yellow:d=2:s=640x360:r=25 -f lavfi -i color=red:d=3:s=640x360:r=25 -filter_complex concat=n=4:v=1:a=0 -pix_fmt yuv420p """ & file & """")
         Return file
     End Function
 

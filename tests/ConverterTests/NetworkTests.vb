@@ -94,6 +94,22 @@ Public Class NetworkTests
         End Try
     End Sub
 
+    ' The session's second video job finds the clip already on the Desktop: Yes replaces it.
+    <Fact>
+    Public Sub WebVideoSecondJobAsksThenReplacesTheFile()
+        Dim output = Path.Combine(Desktop, "clip.mp4")
+        Try
+            Assert.Equal("Téléchargement terminé !", WebVideo("http://localhost/clip.mp4").boxencode.Text)
+            IO.File.WriteAllText(output, "old")
+            Ui.Answers.Enqueue(DialogResult.Yes)
+            Assert.Equal("Téléchargement terminé !", WebVideo("http://localhost/clip.mp4").boxencode.Text)
+            Assert.Contains(Ui.Messages, Function(m) m.Contains("Voulez-vous écraser le fichier ?"))
+            Assert.Equal("h264", Media.Probe(output, "stream=codec_name", "v:0"))
+        Finally
+            IO.File.Delete(output)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WebVideoBadAddressEndsInUrlError()
         WebVideo("http://127.0.0.1/nothing")
