@@ -6,7 +6,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
-APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3 python3-pyftpdlib python3-aiosmtpd xdotool"
+APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3 python3-pyftpdlib python3-aiosmtpd xdotool fonts-liberation2"
 
 setup() {
     local missing=""
@@ -61,8 +61,9 @@ disc() {
 use_winpath() {
     export LD_PRELOAD="$OUT/winpath.so $OUT/xthreads.so" MONO_IOMAP=all
     export PATH="$ROOT/stubs/desktop:$PATH" DESKTOP_OPEN_LOG="$OUT/desktop-open.log"
-    # The regional settings of the French Windows the code was written for (decimal comma).
-    export LANG=fr_FR.UTF-8
+    # The regional settings of the French Windows the code was written for (decimal comma), and
+    # its controls' font (stubs/fonts).
+    export LANG=fr_FR.UTF-8 FONTCONFIG_FILE="$ROOT/stubs/fonts/fonts.conf"
 }
 
 # Network stand-ins (stubs/net): the code's host names point here (/etc/hosts), the stand-in CA is
