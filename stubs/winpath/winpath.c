@@ -249,9 +249,9 @@ struct dirent64 *readdir64(DIR *d)
     return l->i < l->n ? &l->e[l->i++] : NULL;
 }
 struct dirent *readdir(DIR *d) { return (struct dirent *)readdir64(d); }
-int readdir64_r(DIR *d, struct dirent64 *e, struct dirent64 **r)
+static int next_into(DIR *d, void *e, void **r)
 { struct dirent64 *x = readdir64(d); *r = x ? memcpy(e, x, sizeof *x) : NULL; return 0; }
-int readdir_r(DIR *d, struct dirent *e, struct dirent **r)
-{ struct dirent64 *x = readdir64(d); *r = x ? memcpy(e, x, sizeof *x) : NULL; return 0; }
+int readdir64_r(DIR *d, struct dirent64 *e, struct dirent64 **r) { return next_into(d, e, (void **)r); }
+int readdir_r(DIR *d, struct dirent *e, struct dirent **r) { return next_into(d, e, (void **)r); }
 void rewinddir(DIR *d) { drop(d); R(rewinddir)(d); }
 int closedir(DIR *d) { drop(d); return R(closedir)(d); }
