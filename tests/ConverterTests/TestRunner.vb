@@ -47,7 +47,7 @@ Module TestRunner
     ' Passed and failed counts of one class run in its own process; a process that ends without
     ' its count (a crash, or a hang stopped with the programs it started after ClassTimeLimit
     ' seconds) counts as one failure. Mono's crash report is left out: it can hang the crashed process.
-    Private Const ClassTimeLimit = 1200
+    Private Const ClassTimeLimit = 300
     Private Function RunClass(name As String) As Integer()
         Dim child As New ProcessStartInfo("timeout", "-k 10 " & ClassTimeLimit & " mono " & Chr(34) & GetType(TestRunner).Assembly.Location & Chr(34)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         child.EnvironmentVariables("TEST_FILTER") = name & "."
