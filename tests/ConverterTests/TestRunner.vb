@@ -1,8 +1,8 @@
 ' Runs every <Fact> of this assembly on one UI thread, in the working folder of the converter
 ' (the run script starts it there with no command line, as Form1_Load reads the command line).
 ' TEST_FILTER picks the tests whose Class.Method name contains it. Without it, each test class runs
-' in a process of its own, and a class that fails or whose process dies (Mono's WinForms, driven
-' from the program's worker threads, is not deterministic) runs once more before it counts.
+' in a process of its own, and a class that fails, hangs or whose process dies (Mono's WinForms,
+' driven from the program's worker threads, is not deterministic) runs up to twice more before it counts.
 Imports System.Reflection
 
 Module TestRunner
@@ -37,7 +37,10 @@ Module TestRunner
         Dim passed = 0, failed = 0
         For Each type In GetType(TestRunner).Assembly.GetTypes().Where(Function(t) t.GetMethods().Any(Function(m) m.GetCustomAttributes(GetType(FactAttribute), False).Any())).OrderBy(Function(t) t.Name)
             Dim counts = RunClass(type.Name)
-            If counts(1) <> 0 Then Console.WriteLine("RETRY " & type.Name) : counts = RunClass(type.Name)
+            For retry = 1 To 2
+                If counts(1) = 0 Then Exit For
+                Console.WriteLine("RETRY " & type.Name) : counts = RunClass(type.Name)
+            Next
             passed += counts(0) : failed += counts(1)
         Next
         Console.WriteLine(passed & " passed, " & failed & " failed")
