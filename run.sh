@@ -6,6 +6,9 @@
 set -e
 ROOT=$(cd "$(dirname "$0")" && pwd)
 OUT=$ROOT/run
+# The stand-ins that the starts below run in the background, stopped when this script ends.
+STANDINS=""
+trap 'kill $STANDINS 2>/dev/null || true' EXIT
 APT_PACKAGES="mono-complete xvfb xauth gcc ffmpeg handbrake-cli mediainfo dvdauthor exiv2 zip unzip p7zip-full yt-dlp sox python3 python3-pyftpdlib python3-aiosmtpd xdotool fonts-liberation2"
 
 setup() {
@@ -37,7 +40,6 @@ download_site() {
     "$ROOT/stubs/download-site/cpu-registry.sh"
     python3 "$ROOT/stubs/download-site/server.py" 8765 > "$OUT/download-site.log" 2>&1 &
     STANDINS="$STANDINS $!"
-    trap 'kill $STANDINS 2>/dev/null' EXIT
     export http_proxy=http://127.0.0.1:8765 no_proxy=127.0.0.1,localhost,ftp.updates.example,downloads.example,smtp.gmail.com
 }
 
@@ -76,7 +78,6 @@ net_servers() {
     mkdir -p "$XDG_DESKTOP_DIR"; rm -f "$OUT/net/ready"
     /usr/bin/python3 "$ROOT/stubs/net/servers.py" "$OUT/net" "$OUT/app/FFMPEG.exe" > "$OUT/net/servers.log" 2>&1 &
     STANDINS="$STANDINS $!"
-    trap 'kill $STANDINS 2>/dev/null' EXIT
     for i in $(seq 100); do [ -f "$OUT/net/ready" ] && return; sleep 0.1; done
     echo "network stand-ins did not start, see $OUT/net/servers.log" >&2
 }

@@ -214,7 +214,7 @@ static pthread_mutex_t listings_lock = PTHREAD_MUTEX_INITIALIZER;
 static int by_name(const void *a, const void *b)
 { return strcasecmp(((const struct dirent64 *)a)->d_name, ((const struct dirent64 *)b)->d_name); }
 
-static struct listing *drop(DIR *d)
+static void drop(DIR *d)
 {
     struct listing **l, *f = NULL;
     pthread_mutex_lock(&listings_lock);
@@ -223,7 +223,6 @@ static struct listing *drop(DIR *d)
     pthread_mutex_unlock(&listings_lock);
     if (f) free(f->e);
     free(f);
-    return NULL;
 }
 
 struct dirent64 *readdir64(DIR *d)
