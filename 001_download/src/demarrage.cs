@@ -27,6 +27,8 @@ namespace download
 
 		WebClient Client;
 
+		private Exception downloadError;
+
         private void demarrage_Load(System.Object sender, System.EventArgs e)
         {
 
@@ -156,6 +158,7 @@ namespace download
                 {
                     Thread.Sleep(100);
                 } while (! complete);
+                if (downloadError != null) throw downloadError;
             }
 
             // unzip
@@ -170,6 +173,7 @@ namespace download
                 {
                     Thread.Sleep(100);
                 } while (!complete);
+                if (downloadError != null) throw downloadError;
                 completed();
             }
 
@@ -192,12 +196,19 @@ namespace download
                 {
                     Thread.Sleep(100);
                 } while (!complete);
+                if (downloadError != null) throw downloadError;
                 completed();
             }
         }
 
         private void BackgroundDowload_RunWorkerCompleted(object sender, System.ComponentModel.RunWorkerCompletedEventArgs e)
         {
+            if (e.Error != null)
+            {
+                MessageBox.Show(e.Error.Message, "Erreur de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                Download.Enabled = true;
+                return;
+            }
             ControlBox = false;
             etat.Text = "Décompression en cours :";
             totalprogress.Style = ProgressBarStyle.Marquee;
@@ -219,6 +230,7 @@ namespace download
         private void downloadfile()
         {
             complete = false;
+            downloadError = null;
             Client.DownloadProgressChanged += new DownloadProgressChangedEventHandler(client_ProgressChanged);
             Client.DownloadFileCompleted += new System.ComponentModel.AsyncCompletedEventHandler(client_DownloadCompleted);
             Client.DownloadFileAsync(new Uri(url), Application.StartupPath + "\\Drivers\\" + urlfile);
@@ -238,6 +250,7 @@ namespace download
 
         void client_DownloadCompleted(object sender, System.ComponentModel.AsyncCompletedEventArgs e)
         {
+            downloadError = e.Error;
             complete = true;
         }
 
@@ -294,13 +307,16 @@ namespace download
                     proc.WaitForExit();
                 }
             }
-            etat.Text = "Installations des drivers...";
+            Invoke((MethodInvoker)delegate { etat.Text = "Installations des drivers..."; });
             ArrayList al = new ArrayList();
             GetDirectories(Application.StartupPath + "\\Drivers", ref al);
 
-            Download.Enabled = true;
-            ControlBox = true;
-            Close();
+            Invoke((MethodInvoker)delegate
+            {
+                Download.Enabled = true;
+                ControlBox = true;
+                Close();
+            });
         }
 
 
