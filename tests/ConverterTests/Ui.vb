@@ -30,7 +30,13 @@ Module Ui
     End Sub
 
     Private Sub watcher_Tick(sender As Object, e As EventArgs) Handles watcher.Tick
-        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+        Dim boxes As List(Of Form)
+        Try
+            boxes = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+        Catch ex As InvalidOperationException ' a worker's thread opened or closed a window meanwhile: look again on the next tick
+            Return
+        End Try
+        For Each box In boxes
             Messages.Add(box.Text & ": " & String.Join(" ", TextsOf(box)))
             box.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
         Next
