@@ -82,7 +82,7 @@ namespace download
                 {
                     My.MyProject.Computer.FileSystem.CopyFile(singlefile, "zip\\" + endpath, true);
                 }
-                if (endpath == "ffprobe.exe" | endpath == "ffplay.exe" | endpath == "ffmpeg.exe" & Convert.ToDouble(size.Length.ToString()) / 1000000 > 10)
+                if (endpath == "ffprobe.exe" | endpath == "ffplay.exe" | endpath == "ffmpeg.exe" & size.Length / 1000000.0 > 10)
                 {
                     My.MyProject.Computer.FileSystem.CopyFile(singlefile, "FFMPEG\\" + endpath, true);
                 }
@@ -238,14 +238,8 @@ namespace download
 
         void client_ProgressChanged(object sender, DownloadProgressChangedEventArgs e)
         {
-            double bytesIn;
-            double totalBytes;
-            bytesIn = double.Parse(e.BytesReceived.ToString());
-            totalBytes = double.Parse(e.TotalBytesToReceive.ToString());
-            double percentage;
-            percentage = bytesIn / totalBytes;
-            totalprogress.Maximum = checked((int)Math.Round(totalBytes));
-            totalprogress.Value = checked((int)Math.Round(bytesIn));
+            totalprogress.Maximum = checked((int)e.TotalBytesToReceive);
+            totalprogress.Value = checked((int)e.BytesReceived);
         }
 
         void client_DownloadCompleted(object sender, System.ComponentModel.AsyncCompletedEventArgs e)
@@ -337,16 +331,16 @@ namespace download
         private void Panel1_MouseDown(System.Object sender, System.Windows.Forms.MouseEventArgs e)
         {
             drag = true;
-            mousex = System.Convert.ToInt32(Cursor.Position.X - this.Left);
-            mousey = System.Convert.ToInt32(Cursor.Position.Y - this.Top);
+            mousex = Cursor.Position.X - this.Left;
+            mousey = Cursor.Position.Y - this.Top;
         }
 
         private void Panel1_MouseMove(System.Object sender, System.Windows.Forms.MouseEventArgs e)
         {
             if (drag == true)
             {
-                this.Top = System.Convert.ToInt32(Cursor.Position.Y - mousey);
-                this.Left = System.Convert.ToInt32(Cursor.Position.X - mousex);
+                this.Top = Cursor.Position.Y - mousey;
+                this.Left = Cursor.Position.X - mousex;
             }
         }
 
