@@ -35,6 +35,7 @@ Public Class demarrage
     Private Sub LOAD_close() Handles MyBase.FormClosed
 
         BackgroundDowload.CancelAsync()
+        Client.CancelAsync()
 
         '---------If a driver is missing--------'
 
@@ -491,6 +492,11 @@ Public Class demarrage
 
     Private Sub BackgroundDowload_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundDowload.RunWorkerCompleted
 
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            If Not Me.IsDisposed Then Download.Enabled = True
+            Return
+        End If
+
         MyBase.ControlBox = False
 
         etat.Text = "Décompression en cours :"
@@ -514,6 +520,7 @@ Public Class demarrage
     End Sub
     Private Sub downloadfile()
 
+        If BackgroundDowload.CancellationPending Then Throw New OperationCanceledException()
         Threading.Thread.Sleep(300)
         progressbar.Value = 0
 
@@ -529,6 +536,7 @@ Public Class demarrage
 
         Dim bytesReceived As Double = Double.Parse(e.BytesReceived.ToString())
         Dim totalBytes As Double = Double.Parse(e.TotalBytesToReceive.ToString())
+        If totalBytes <= 0 Then Return
         Dim percentage As Double = bytesReceived / totalBytes
 
 
@@ -557,12 +565,14 @@ Public Class demarrage
 
     Private Sub client_DownloadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
 
+        If (e.Error IsNot Nothing OrElse e.Cancelled) AndAlso File.Exists(Application.StartupPath & "\Drivers\" & urlfile) Then File.Delete(Application.StartupPath & "\Drivers\" & urlfile)
         complete = True
 
     End Sub
 
     Private Sub completed()
 
+        If BackgroundDowload.CancellationPending Then Throw New OperationCanceledException()
         If FileIO.FileSystem.FileExists("Drivers\" & urlfile) = True Then
             Dim infos As New FileInfo("Drivers\" & urlfile)
             Dim localFile3 As Long = infos.Length
@@ -570,8 +580,10 @@ Public Class demarrage
             Dim myWebClient3 As New WebClient()
             Dim myWebFile3 As Stream = myWebClient3.OpenRead(url)
             webFileSize3 = Convert.ToInt64(myWebClient3.ResponseHeaders("Content-Length"))
+            myWebFile3.Close()
+            myWebClient3.Dispose()
 
-            If (localFile3 <> webFileSize3) Then
+            If (webFileSize3 > 0 AndAlso localFile3 <> webFileSize3) Then
 
                 My.Computer.FileSystem.DeleteFile("Drivers\" & urlfile)
                 progressbar.value = 0
@@ -712,16 +724,18 @@ Public Class demarrage
             End If
         Next
 
-        etat.Text = "Installations des drivers..."
+        Me.Invoke(New MethodInvoker(Sub() etat.Text = "Installations des drivers..."))
 
         Dim DirectoryList As New ArrayList
 
         GetDirectories(Application.StartupPath & "\Drivers", DirectoryList)
 
-        Download.Enabled = True
+        Me.Invoke(New MethodInvoker(Sub()
+                                        Download.Enabled = True
 
-        MyBase.ControlBox = True
-        MyBase.Close()
+                                        Me.ControlBox = True
+                                        Me.Close()
+                                    End Sub))
 
     End Sub
 
