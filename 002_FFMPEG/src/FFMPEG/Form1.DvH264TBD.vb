@@ -134,7 +134,7 @@ Partial Public Class Form1
                         Dim selectcodepath As SaveFileDialog = New SaveFileDialog
                         selectcodepath.RestoreDirectory = True
                         selectcodepath.ShowHelp = True
-                        selectcodepath.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        selectcodepath.InitialDirectory = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
                         selectcodepath.Title = "Sauvegarde fichier"
                         selectcodepath.Filter = "Tous les fichiers|*.*"
                         If selectcodepath.ShowDialog = DialogResult.OK Then
@@ -169,8 +169,7 @@ Partial Public Class Form1
                     ElseIf CheckBox2.Checked Then
                         Dim dateiInfoReader As System.IO.FileInfo
                         dateiInfoReader = My.Computer.FileSystem.GetFileInfo(source_file)
-                        source_file = dateiInfoReader.DirectoryName
-                        Process.Start(source_file)
+                        Process.Start(dateiInfoReader.DirectoryName)
                     End If
                     ' Overwriting is allowed here because the target either did not exist or the
                     ' user chose Yes.
@@ -319,8 +318,7 @@ Partial Public Class Form1
                     ElseIf CheckBox2.Checked Then
                         Dim dateiInfoReader As System.IO.FileInfo
                         dateiInfoReader = My.Computer.FileSystem.GetFileInfo(source_file)
-                        source_file = dateiInfoReader.DirectoryName
-                        Process.Start(source_file)
+                        Process.Start(dateiInfoReader.DirectoryName)
                     End If
                     ' The file moved here is the one ffmpeg wrote to finalname & ComboBox2.Text,
                     ' which is the same path as outputfile.
