@@ -59,10 +59,12 @@ Partial Public Class Form1
 
             nomtemp = Path.GetFileName(item)
             invisiblefoldercreation = New IO.DirectoryInfo(encodefolder)
-            ' CreateSubdirectory returns the existing folder when temp is already there, so a
-            ' leftover folder does not stop the batch.
-            invisiblefoldercreation.CreateSubdirectory("temp")
-            hiddenfolder = encodefolder + "\temp\"
+            Dim encoded As Boolean = False
+            ' A folder named temp that is already there is left untouched, and another unused
+            ' name is taken instead.
+            Dim tempname As String = TempFolderName(encodefolder)
+            invisiblefoldercreation.CreateSubdirectory(tempname)
+            hiddenfolder = encodefolder + "\" + tempname + "\"
             Dim attributes = New IO.DirectoryInfo(hiddenfolder)
             ' Assigning the attribute replaces any others, so the folder ends up with Hidden only.
             attributes.Attributes = IO.FileAttributes.Hidden
@@ -73,7 +75,7 @@ Partial Public Class Form1
             namenoextension = Path.GetFileNameWithoutExtension(nomtemp)
             ' Same example gives "D:\vid\clip_H.264.mp4".
             output = encodefolder + "\" & namenoextension & "_H.264" & ComboBox2.Text
-            dim2 = encodefolder + "\temp\" + nomtemp
+            dim2 = hiddenfolder + nomtemp
             interlaceinfo = "-pix_fmt yuv420p "
 
             If entrelace = 1 Then
@@ -125,7 +127,7 @@ Partial Public Class Form1
                         savefile = New SaveFileDialog
                         savefile.RestoreDirectory = True
                         savefile.ShowHelp = True
-                        savefile.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        savefile.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
@@ -181,8 +183,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         filename = My.Computer.FileSystem.GetFileInfo(item)
-                        item = filename.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        System.Diagnostics.Process.Start(filename.DirectoryName)
                     End If
 
                     ' Overwrite is True so a "Yes" answer to the earlier prompt replaces the
@@ -198,6 +199,8 @@ Partial Public Class Form1
                         ' fencode holds a count as text. VB converts it to a number, subtracts one
                         ' and stores it back, so non-numeric text throws here.
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch
@@ -207,9 +210,9 @@ Partial Public Class Form1
                 End Try
 
 
-                ' Upload runs only when an FTP setting is present and the batch has not been
-                ' cancelled.
-                If Form7.FTP <> Nothing And cancelled = False Then
+                ' Upload runs only when an FTP setting is present, the item was encoded and the
+                ' batch has not been cancelled.
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
 
                     uploadfile = output
                     destinationpath = encodefolder
@@ -294,14 +297,16 @@ Partial Public Class Form1
 
             nomtemp = Path.GetFileName(item)
             invisiblefoldercreation = New IO.DirectoryInfo(encodefolder)
-            invisiblefoldercreation.CreateSubdirectory("temp")
-            hiddenfolder = encodefolder + "\temp\"
+            Dim encoded As Boolean = False
+            Dim tempname As String = TempFolderName(encodefolder)
+            invisiblefoldercreation.CreateSubdirectory(tempname)
+            hiddenfolder = encodefolder + "\" + tempname + "\"
             Dim attributes = New IO.DirectoryInfo(hiddenfolder)
             attributes.Attributes = IO.FileAttributes.Hidden
             cheminsortie = hiddenfolder + nomtemp + ComboBox2.Text
             namenoextension = Path.GetFileNameWithoutExtension(nomtemp)
             output = encodefolder + "\" & namenoextension & "_H.264" & ComboBox2.Text
-            dim2 = encodefolder + "\temp\" + nomtemp
+            dim2 = hiddenfolder + nomtemp
             interlaceinfo = "-pix_fmt yuv420p "
 
             If entrelace = 1 Then
@@ -344,7 +349,7 @@ Partial Public Class Form1
                         savefile = New SaveFileDialog
                         savefile.RestoreDirectory = True
                         savefile.ShowHelp = True
-                        savefile.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        savefile.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
@@ -383,8 +388,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         filename = My.Computer.FileSystem.GetFileInfo(item)
-                        item = filename.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        System.Diagnostics.Process.Start(filename.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(cheminsortie, output, True)
@@ -394,6 +398,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(output)
                         errlist.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch
@@ -403,7 +409,7 @@ Partial Public Class Form1
                 End Try
 
 
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
 
                     uploadfile = output
                     destinationpath = encodefolder
@@ -480,14 +486,16 @@ Partial Public Class Form1
 
             nomtemp = Path.GetFileName(item)
             invisiblefoldercreation = New IO.DirectoryInfo(encodefolder)
-            invisiblefoldercreation.CreateSubdirectory("temp")
-            hiddenfolder = encodefolder + "\temp\"
+            Dim encoded As Boolean = False
+            Dim tempname As String = TempFolderName(encodefolder)
+            invisiblefoldercreation.CreateSubdirectory(tempname)
+            hiddenfolder = encodefolder + "\" + tempname + "\"
             Dim attributes = New IO.DirectoryInfo(hiddenfolder)
             attributes.Attributes = IO.FileAttributes.Hidden
             cheminsortie = hiddenfolder + nomtemp + ComboBox2.Text
             namenoextension = Path.GetFileNameWithoutExtension(nomtemp)
             output = encodefolder + "\" & namenoextension & "_H.264" & ComboBox2.Text
-            dim2 = encodefolder + "\temp\" + nomtemp
+            dim2 = hiddenfolder + nomtemp
             interlaceinfo = "-pix_fmt yuv420p "
 
             If entrelace = 1 Then
@@ -530,7 +538,7 @@ Partial Public Class Form1
                         savefile = New SaveFileDialog
                         savefile.RestoreDirectory = True
                         savefile.ShowHelp = True
-                        savefile.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        savefile.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
@@ -569,8 +577,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         filename = My.Computer.FileSystem.GetFileInfo(item)
-                        item = filename.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        System.Diagnostics.Process.Start(filename.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(cheminsortie, output, True)
@@ -580,6 +587,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(output)
                         errlist.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch
@@ -589,7 +598,7 @@ Partial Public Class Form1
                 End Try
 
 
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
 
                     uploadfile = output
                     destinationpath = encodefolder

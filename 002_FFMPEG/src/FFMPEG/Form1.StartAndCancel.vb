@@ -365,5 +365,21 @@ Partial Public Class Form1
         If Not errorDetected.Count = 0 Then MessageBox.Show("Le ou les fichiers suivants n'ont pas pu être traités :" + vbCrLf + vbCrLf + String.Join(Environment.NewLine, errorDetected.ToArray()), "Problème d'encodage", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
+    ''' <summary>
+    ''' The name of the hidden work folder that a job creates in parent and deletes with all its
+    ''' contents: "temp", or "temp1", "temp2"... when a folder of that name is already there, so
+    ''' that no folder of the user's is used and deleted. The closing window deletes the last one.
+    ''' </summary>
+    Private Function TempFolderName(ByVal parent As String) As String
+        Dim tempname As String = "temp"
+        Dim tempindex As Integer = 0
+        Do While My.Computer.FileSystem.DirectoryExists(parent & "\" & tempname)
+            tempindex += 1
+            tempname = "temp" & tempindex
+        Loop
+        worktemp = parent & "\" & tempname
+        Return tempname
+    End Function
+
 End Class
 End Namespace

@@ -148,6 +148,10 @@ Partial Public Class Form1
 	Private tcupgrade As String
 	Private showdestination As String
 	Public Shared thumbnails As String
+	''' <summary>
+	''' The work folder that the last job created (TempFolderName).
+	''' </summary>
+	Private worktemp As String
 	Public Shared dpisize As String
 	Private unzipfile As String
 	Private suspend As Boolean = False
