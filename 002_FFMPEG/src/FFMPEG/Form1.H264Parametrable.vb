@@ -275,7 +275,7 @@ Partial Public Class Form1
                 compdirectory = srcdirectory + "\" + sname + "_H.264" + ComboBox2.Text
                 If IO.File.Exists(compdirectory) Then
                     Dim DialogResult As DialogResult
-                    DialogResult = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier " + sname + "_H.264" + ComboBox2.Text + " existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+                    DialogResult = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier " + sname + "_H.264" + ComboBox2.Text + " existe déjà", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning)
                     If DialogResult = Windows.Forms.DialogResult.Cancel Then
                         My.Computer.FileSystem.DeleteDirectory(compdirectory1, FileIO.DeleteDirectoryOption.DeleteAllContents)
                         cancelled = True
@@ -303,7 +303,7 @@ Partial Public Class Form1
                         Dim SaveFileDialog As New SaveFileDialog
                         SaveFileDialog.RestoreDirectory = True
                         SaveFileDialog.ShowHelp = True
-                        SaveFileDialog.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
                         If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -362,10 +362,9 @@ Partial Public Class Form1
                     ElseIf CheckBox2.Checked = True Then
                         Dim SourceFileInfo1 As System.IO.FileInfo
                         SourceFileInfo1 = My.Computer.FileSystem.GetFileInfo(item)
-                        ' From here on item holds the source folder rather than the file, and that
-                        ' is the value the error list receives below.
-                        item = SourceFileInfo1.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        ' item still holds the file, and that is the value the error list
+                        ' receives below.
+                        System.Diagnostics.Process.Start(SourceFileInfo1.DirectoryName)
                     End If
 
                     ' Overwrite is True because a Yes answer to the prompt leaves the old file in
