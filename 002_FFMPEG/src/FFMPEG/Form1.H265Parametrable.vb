@@ -296,7 +296,7 @@ Partial Public Class Form1
                 finalname = dest & "\" & fullname4 & "_H.265" & ComboBox2.Text
 
                 If System.IO.File.Exists(finalname) Then
-                    Dim result As DialogResult = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier " & fullname4 & "_H.265" & ComboBox2.Text & " existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+                    Dim result As DialogResult = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier " & fullname4 & "_H.265" & ComboBox2.Text & " existe déjà", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation)
                     If result = DialogResult.Cancel Then
                         My.Computer.FileSystem.DeleteDirectory(folder, FileIO.DeleteDirectoryOption.DeleteAllContents)
                         cancelled = True
@@ -322,13 +322,13 @@ Partial Public Class Form1
                         Dim savedialog As New SaveFileDialog()
                         savedialog.RestoreDirectory = True
                         savedialog.ShowHelp = True
-                        savedialog.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        savedialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         savedialog.Title = "Sauvegarde fichier"
                         savedialog.Filter = "Tous les fichiers|*.*"
 
                         Dim code As String
 
-                        If savedialog.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() savedialog.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             code = savedialog.FileName & ".enc"
 
                             Dim export As New StreamWriter(code)
@@ -378,8 +378,7 @@ Partial Public Class Form1
                             If CheckBox2.Checked = True Then
                                 Dim file2 As IO.FileInfo
                                 file2 = My.Computer.FileSystem.GetFileInfo(file)
-                                file = file2.DirectoryName
-                                System.Diagnostics.Process.Start(file)
+                                System.Diagnostics.Process.Start(file2.DirectoryName)
                             End If
                         End If
                     End If
@@ -401,7 +400,7 @@ Partial Public Class Form1
                 Catch ex As Exception
                     ' Any exception during encoding or moving marks the file as failed. The loop
                     ' then goes on to the next file.
-                    My.Computer.FileSystem.DeleteDirectory(folder, FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    If Directory.Exists(folder) Then My.Computer.FileSystem.DeleteDirectory(folder, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     sb.Add(file)
                     fencode.Text = fencode.Text - 1
 
