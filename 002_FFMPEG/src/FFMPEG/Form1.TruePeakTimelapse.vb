@@ -29,16 +29,16 @@ Partial Public Class Form1
             Dim dir_1 As New DirectoryInfo(dir)
             ' A hidden temp folder is created beside each source. Every exit path below deletes it
             ' with its contents.
-            dir_1.CreateSubdirectory("temp")
-            Dim destWAV As String = dir & "\temp\"
+            Dim tempName As String = TempFolderName(dir)
+            dir_1.CreateSubdirectory(tempName)
+            Dim destWAV As String = dir & "\" & tempName & "\"
             Dim dir_2 As New DirectoryInfo(destWAV)
             dir_2.Attributes = FileAttributes.Hidden
             Dim fichiersource As String = destWAV & sFile & ".wav"
             Dim filename As String = Path.GetFileNameWithoutExtension(sFile)
             Dim fichierdest As String = dir & "\" & filename & ".wav"
-            ' Every source is extracted to the same temp\Loudness.wav, which is overwritten for
-            ' each file.
-            Dim wavfile = dir & "\temp\Loudness"
+            ' Each source is extracted to Loudness.wav inside its own temp folder.
+            Dim wavfile = destWAV & "Loudness"
             inoutfunction()
 
 
@@ -88,7 +88,7 @@ Partial Public Class Form1
                         Dim SaveFileDialog1 As New SaveFileDialog
                         SaveFileDialog1.RestoreDirectory = True
                         SaveFileDialog1.ShowHelp = True
-                        SaveFileDialog1.InitialDirectory = ("C:\Documents and settings\%username%\Bureau")
+                        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog1.Title = ("Sauvegarde fichier")
                         SaveFileDialog1.Filter = ("Tous les fichiers|*.*")
 
@@ -281,9 +281,10 @@ Partial Public Class Form1
 
                 Dim result As DialogResult
 
-                If System.IO.File.Exists(destination & "\Timelapse_Lossless.mp4") Then
-                    result = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier Timelapse_Lossless.mp4 existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+                If System.IO.File.Exists(destination & "\Timelapse.mp4") Then
+                    result = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier Timelapse.mp4 existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
                     If result = DialogResult.No Then
+                        g = 0
                         cancelled = True
                         Exit Sub
                     ElseIf result = DialogResult.Yes Then
@@ -303,6 +304,7 @@ Partial Public Class Form1
                     If System.IO.File.Exists(destination & "\Timelapse_2pass.mp4") Then
                         result = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier Timelapse_2pass.mp4 existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
                         If result = DialogResult.No Then
+                            g = 0
                             cancelled = True
                             Exit Sub
                         ElseIf result = DialogResult.Yes Then
@@ -323,6 +325,7 @@ Partial Public Class Form1
                     If System.IO.File.Exists(destination & "\Timelapse.mp4") Then
                         result = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier Timelapse.mp4 existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
                         If result = DialogResult.No Then
+                            g = 0
                             cancelled = True
                             Exit Sub
                         ElseIf result = DialogResult.Yes Then
@@ -344,6 +347,7 @@ Partial Public Class Form1
             If System.IO.File.Exists(destination & "\Timelapse.mov") Then
                 result = MessageBox.Show("Voulez-vous écraser le fichier ?", "Le fichier Timelapse.mov existe déjà", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
                 If result = DialogResult.No Then
+                    g = 0
                     cancelled = True
                     Exit Sub
                 ElseIf result = DialogResult.Yes Then
@@ -352,7 +356,7 @@ Partial Public Class Form1
             End If
 
             ' qtrle takes no bitrate, so debit is not used on the QuickTime path.
-            v1 = "-r " & framerate & " -i " & Chr(34) & sourcevideo & Chr(34) & croppax & " -vcodec qtrle -an -y " & Chr(34) & destination & "\Timelapse.mov" & Chr(34)
+            v1 = "-r " & framerate & " -i " & Chr(34) & sourcevideo & Chr(34) & croppax & crop & " -vcodec qtrle -an -y " & Chr(34) & destination & "\Timelapse.mov" & Chr(34)
             v2 = vbNullString
 
         End If
