@@ -154,6 +154,7 @@ Partial Public Class Form1
             End If
 
             If ckreplace = 1 Then
+                Dim encodeok As Boolean = False
 
                 Try
 
@@ -205,8 +206,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim pathfichier As FileInfo = My.Computer.FileSystem.GetFileInfo(line)
-                        line = pathfichier.DirectoryName
-                        System.Diagnostics.Process.Start(line)
+                        System.Diagnostics.Process.Start(pathfichier.DirectoryName)
                     End If
 
                     ' Overwrite is passed because the user already agreed at the prompt above to
@@ -219,13 +219,13 @@ Partial Public Class Form1
                     Dim fip As FileInfo = My.Computer.FileSystem.GetFileInfo(QTname)
                     If fip.Length = 0 Then ' If file is empty remove it and count a + 1 (display error)
                         My.Computer.FileSystem.DeleteFile(QTname)
-                        ' If only CheckBox2 is checked, line was replaced by the source folder
-                        ' above, so the folder is what gets listed.
+                        ' line still holds the source file, so its name is what gets listed.
                         lines.Add(line)
                         ' fencode holds a number as text. VB converts it for the subtraction and
                         ' stores the result back as text.
                         fencode.Text = fencode.Text - 1
                     End If
+                    encodeok = fip.Length <> 0
 
                 Catch ex As Exception
                     My.Computer.FileSystem.DeleteDirectory(pathfichiertemp, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -234,7 +234,7 @@ Partial Public Class Form1
 
                 End Try
 
-                If Not Form7.FTP = Nothing And cancelled = False Then
+                If Not Form7.FTP = Nothing And cancelled = False And encodeok Then
 
                     uploadfile = QTname
                     destinationpath = destination
