@@ -187,13 +187,12 @@ Partial Public Class Form1
                     fencode.Text -= 1
                 End Try
 
-                ' After the Catch above has deleted the temp folder this test also fires, so the
-                ' file is listed a second time; Exit For then abandons every remaining file in the
-                ' batch.
+                ' After the Catch above has deleted the temp folder this test also fires; the file
+                ' is listed only once and the batch goes on with the next file.
                 If Not System.IO.File.Exists(dirName2 & ".mpg") Then
-                    My.Computer.FileSystem.DeleteDirectory(dirTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
-                    badlist.Add(fich)
-                    Exit For
+                    If System.IO.Directory.Exists(dirTemp) Then My.Computer.FileSystem.DeleteDirectory(dirTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    If Not badlist.Contains(fich) Then badlist.Add(fich)
+                    Continue For
                 End If
 
                 tempsrestant.Visible = False
@@ -251,7 +250,7 @@ Partial Public Class Form1
                     Dim sfd As SaveFileDialog = New SaveFileDialog()
                     sfd.RestoreDirectory = True
                     sfd.ShowHelp = True
-                    sfd.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                    sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                     sfd.Title = "Sauvegarde fichier"
                     sfd.Filter = "Tous les fichiers|*.*"
 
@@ -317,9 +316,9 @@ Partial Public Class Form1
                 End Try
 
                 If Not System.IO.File.Exists(dirName2 & ".mpg") Then
-                    My.Computer.FileSystem.DeleteDirectory(dirTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
-                    badlist.Add(fich)
-                    Exit For
+                    If System.IO.Directory.Exists(dirTemp) Then My.Computer.FileSystem.DeleteDirectory(dirTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    If Not badlist.Contains(fich) Then badlist.Add(fich)
+                    Continue For
                 End If
 
                 boxencode.Text = "Création des fichiers au format DVD"
