@@ -57,11 +57,11 @@ Partial Public Class Form1
                     If line.Contains("files") Then
                         Dim words() As String = Regex.Split(line, "\s+")
                         ' The second whitespace-separated token of the first line containing
-                        ' "files" becomes the bar's maximum. Progress is later set to the bytes on
-                        ' disk, so both must be in the same unit. If no line contains "files",
+                        ' "files", in kilobytes, becomes the bar's maximum. Progress is later set to
+                        ' the kilobytes on disk, so both must be in the same unit. If no line contains "files",
                         ' ReadLine returns Nothing, Contains throws, and the outer Catch reports a
                         ' failed extraction.
-                        ProgressBar1.Maximum = words(1)
+                        ProgressBar1.Maximum = CInt(CLng(words(1)) \ 1024)
                         Exit While
                     End If
                 End While
@@ -89,7 +89,7 @@ Partial Public Class Form1
                         ' A total above Maximum makes this assignment throw. The empty Catch
                         ' swallows that, and also a folder that 7za has not created yet, so the
                         ' loop keeps polling until 7za exits.
-                        Me.ProgressBar1.Value = TailleTotale
+                        Me.ProgressBar1.Value = CInt(TailleTotale \ 1024)
                     Catch
                     End Try
                 Loop Until objzip.HasExited
@@ -124,7 +124,7 @@ Partial Public Class Form1
     Private Sub BackgroundUNZIP_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundUNZIP.RunWorkerCompleted
         Me.ListBox1.Enabled = True
         Me.settings.Enabled = True
-        ' The unzip loop stored a byte count in Maximum. Resetting it to 100 gives the percentage
+        ' The unzip loop stored a size in kilobytes in Maximum. Resetting it to 100 gives the percentage
         ' used by the upload progress.
         Me.ProgressBar1.Maximum = 100
         Call termine()
@@ -356,8 +356,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim file As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                        item = file.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        System.Diagnostics.Process.Start(file.DirectoryName)
                     End If
 
                     'Déplacement du fichier
@@ -447,10 +446,10 @@ Partial Public Class Form1
         Dim dlg As New SaveFileDialog
         dlg.RestoreDirectory = True
         dlg.ShowHelp = True
-        dlg.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+        dlg.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         dlg.Title = "Choix du nom du fichier"
         dlg.Filter = "Tous les fichiers|*.*"
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If CType(Me.Invoke(New Func(Of DialogResult)(Function() dlg.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
             ' The chosen name gets the first item's extension appended, so "C:\out\clip" becomes
             ' "C:\out\clip.mov" for .mov inputs.
             outputfile = dlg.FileName & extension
@@ -494,7 +493,7 @@ Partial Public Class Form1
         If exportaudio = 1 Then
             ' Streams are copied without re-encoding, so every input must share the same codec
             ' settings for the join to play correctly.
-            Dim argentranslation As String = " -threads 8 -f concat -i " & Chr(34) & temppath & "BoutàBout.txt" & Chr(34) & " -acodec copy -c copy " & Chr(34) & boutabout & Chr(34)
+            Dim argentranslation As String = " -threads 8 -f concat -safe 0 -i " & Chr(34) & temppath & "BoutàBout.txt" & Chr(34) & " -acodec copy -c copy " & Chr(34) & boutabout & Chr(34)
             Try
                 boxencode.Text = "Bout à bout en cours ..."
                 objProcess.StartInfo.Arguments = argentranslation
@@ -590,7 +589,7 @@ Partial Public Class Form1
                 UploadRequest.Method = WebRequestMethods.Ftp.DeleteFile
                 ' The partly sent file is deleted on the server. A WebException, for example when
                 ' the file does not exist there yet, is ignored.
-                UploadRequest.GetResponse()
+                UploadRequest.GetResponse().Close()
             Catch ex As WebException
 
             End Try
