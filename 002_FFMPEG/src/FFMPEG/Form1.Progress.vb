@@ -91,7 +91,7 @@ Partial Public Class Form1
         Dim sortie As String
         ' In Storyboard mode stderr is read to the end of the stream. Other modes stop as soon as
         ' the process has exited, so lines still buffered at that moment are not reported.
-        If ComboBox1.Text = "Storyboard" Then
+        If ComboBox1.Text = "StoryBoard" Then
             Do
                 Dim StreamReader As System.IO.StreamReader = objProcess.StandardError
                 sortie = StreamReader.ReadLine
@@ -296,17 +296,17 @@ Partial Public Class Form1
                     Form2.btimecode4 = CDbl(Form2.btimecode4) + CDbl(tcnnm(1))
                 End If
             Else
-                If CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 < 10 Then
-                    Form2.btimecode4 = "0" & CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4
-                ElseIf CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 > 25 Or CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 = 25 Then
+                If CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 < 10 Then
+                    Form2.btimecode4 = "0" & CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4
+                ElseIf CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 > 25 Or CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 = 25 Then
                     Form2.btimecode3 = CDbl(Form2.btimecode3) + 1
-                    If CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 - 25 < 10 Then
-                        Form2.btimecode4 = "0" & CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 - 25
+                    If CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 - 25 < 10 Then
+                        Form2.btimecode4 = "0" & CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 - 25
                     Else
-                        Form2.btimecode4 = CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4 - 25
+                        Form2.btimecode4 = CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4 - 25
                     End If
                 Else
-                    Form2.btimecode4 = CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) / 4
+                    Form2.btimecode4 = CDbl(Form2.btimecode4) + CDbl(tcnnm(1)) \ 4
                 End If
             End If
 
@@ -392,13 +392,13 @@ Partial Public Class Form1
             Dim val() As String
             Dim esb As String
             ffmpeg.Text = sortie
-            ' This line is taken as completion. The function returns at 100% before the process
-            ' exits, so the WaitForExit, Close and cancel reset below are not reached on this
-            ' path.
+            ' This line is taken as completion. The loop ends at 100%, and the WaitForExit, Close
+            ' and cancel reset below then run.
+            If sortie Is Nothing Then Exit Do
             If sortie.Contains("Muxing: this may take awhile...") Then
                 ProgressBar1.Value = 100
                 Me.Text = ProgressBar1.Value & "%" & " - " & nom
-                Return 0
+                Exit Do
             End If
             If Not sortie.Contains("Searching") Then
                 If sortie.Contains("Encoding:") Then
@@ -457,6 +457,7 @@ Partial Public Class Form1
             Dim StreamReader As System.IO.StreamReader = objripcd.StandardError
             sortie = StreamReader.ReadLine
             ffmpeg.Text = sortie
+            If sortie Is Nothing Then Exit Do
             If sortie.Contains("tracks:") Then
                 esp2 = sortie.Split(":")
                 ' tracks is the first comma-separated item of the third colon field.
@@ -464,7 +465,7 @@ Partial Public Class Form1
                 tracks = esp3(0)
             End If
         Loop Until tracks <> vbNullString
-        objripcd.Kill()
+        If Not objripcd.HasExited Then objripcd.Kill()
         objripcd.WaitForExit()
         cancel.Enabled = False
         Return 0
