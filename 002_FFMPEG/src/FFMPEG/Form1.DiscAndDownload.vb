@@ -20,6 +20,7 @@ Partial Public Class Form1
         Do
             Dim reo As System.IO.StreamReader = objripcd.StandardError
             line = reo.ReadLine()
+            If line Is Nothing Then Exit Do
             ffmpeg.Text = line
             If line.Contains("%") Then
                 Dim str As String = line
@@ -175,7 +176,7 @@ Partial Public Class Form1
             line = reo.ReadLine()
             ffmpeg.Text = line
 
-            If line = Nothing Then
+            If line Is Nothing Then
                 Exit Do
             End If
 
@@ -263,7 +264,7 @@ Partial Public Class Form1
                 Dim titre As String
                 titre = reo.ReadLine()
                 ffmpeg.Text = titre
-                If cancelled Then
+                If cancelled Or titre Is Nothing Then
                     Exit Do
                 Else
                     If titre <> Nothing Then
@@ -292,6 +293,7 @@ Partial Public Class Form1
                 Dim reo As System.IO.StreamReader = objweb.StandardOutput
                 Dim titre As String
                 titre = reo.ReadLine()
+                If titre Is Nothing Then Exit Do
                 If titre <> Nothing Then
                     webname = titre & webnameext
                 End If
