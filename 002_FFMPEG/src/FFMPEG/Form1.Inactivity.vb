@@ -36,52 +36,6 @@ Partial Public Class Form1
             ' A manual hold is checked first, so while wait is set, neither the Background option
             ' nor the input time is consulted.
             If wait = True Then
-                If suspend = True Then
-                    Try
-                        ResumeProcess(objraw)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objzip)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objlufs)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objweb)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objProcess)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objframe)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objburn)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objripcd)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objrip)
-                    Catch
-                    End Try
-                    Try
-                        ResumeProcess(objdvd)
-                    Catch
-                    End Try
-                    suspend = False
-                    Exit Sub
-                End If
-
-
                 If suspend = False Then
                     Try
                         SuspendProcess(objraw)
