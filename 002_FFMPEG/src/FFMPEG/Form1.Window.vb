@@ -90,8 +90,10 @@ Partial Public Class Form1
 
                     FindFiles(ListBox1.Items.Item(0))
                 End If
-            Catch
+            Catch ex As ArgumentOutOfRangeException
                 MessageBox.Show("Votre dossier ne contient aucun fichier", "Ouvrir dans Shutter Encoder", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Ouvrir dans Shutter Encoder", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
 
@@ -127,7 +129,7 @@ suite:
             My.Computer.Registry.ClassesRoot.CreateSubKey("Directory\shell\" & "Ouvrir dans Shutter Encoder\command").SetValue("", Application.ExecutablePath & " " & Chr(34) & "%1" & Chr(34) & " ", RegistryValueKind.String)
             My.Computer.Registry.ClassesRoot.CreateSubKey(".enc").SetValue("", ".enc", RegistryValueKind.String)
             My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\shell\open\command").SetValue("", Application.ExecutablePath & " " & Chr(34) & "%l" & Chr(34) & " ", RegistryValueKind.String)
-            My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\DefaultIcon").SetValue("icon", Application.ExecutablePath)
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\DefaultIcon").SetValue("", Application.ExecutablePath)
         Catch
         End Try
 
@@ -269,10 +271,13 @@ suite:
             ftpthread.KeepAlive = True
             ftpthread.Method = System.Net.WebRequestMethods.Ftp.ListDirectory
             Dim objReader As System.IO.StreamReader = Nothing ' declaration du lecteur de résultat FTP
+            Dim ftpResponse As System.Net.WebResponse = Nothing
+            Dim latest As String = Nothing
 
             Try
 
-                objReader = New System.IO.StreamReader(ftpthread.GetResponse.GetResponseStream())
+                ftpResponse = ftpthread.GetResponse()
+                objReader = New System.IO.StreamReader(ftpResponse.GetResponseStream())
                 Dim files As String = Nothing
                 Do Until objReader.EndOfStream
                     files = objReader.ReadLine()
@@ -280,9 +285,12 @@ suite:
                         Dim ListNumber() As String = files.ToLower.Split("v")
                         Dim ListNamber() As String = nom.ToLower.Split("v")
                         Dim filenumber As String = Path.GetFileNameWithoutExtension(ListNumber(1).Replace("ersion", "").Replace(")", ""))
-                        Dim Namnumber As String = ListNamber(1).Replace("ersion", "").Replace(")", "").Replace(".", "")
-                        downloadfile = files
-                        If filenumber.Replace(".", "") > Namnumber Then
+                        Dim Namnumber As String = ListNamber(1).Replace("ersion", "").Replace(")", "")
+                        If latest Is Nothing OrElse CompareVersions(filenumber, latest) > 0 Then
+                            downloadfile = files
+                            latest = filenumber
+                        End If
+                        If CompareVersions(filenumber, Namnumber) > 0 Then
                             Dim result As String = MessageBox.Show("Voulez-vous la télécharger ?", "Une nouvelle mise à jour est disponible", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                             If result = DialogResult.Yes Then
                                 startupdate = 1
@@ -294,6 +302,13 @@ suite:
                 Loop
 
             Catch
+            Finally
+                If objReader IsNot Nothing Then
+                    objReader.Close()
+                End If
+                If ftpResponse IsNot Nothing Then
+                    ftpResponse.Close()
+                End If
             End Try
 
         Catch
@@ -301,6 +316,18 @@ suite:
         End Try
 
     End Sub
+
+    Private Shared Function CompareVersions(ByVal a As String, ByVal b As String) As Integer
+        Dim pa As String() = a.Trim().Split("."c)
+        Dim pb As String() = b.Trim().Split("."c)
+        For k As Integer = 0 To Math.Max(pa.Length, pb.Length) - 1
+            Dim va As Integer = If(k < pa.Length, CInt(Val(pa(k))), 0)
+            Dim vb As Integer = If(k < pb.Length, CInt(Val(pb(k))), 0)
+            If va <> vb Then Return va.CompareTo(vb)
+        Next
+        Return 0
+    End Function
+
     Private Sub newversion_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles newversion.RunWorkerCompleted
         If startupdate = 1 Then
             Me.Hide()
@@ -443,16 +470,22 @@ suite:
         Else
             player.StartInfo.Arguments = "-i " & Chr(34) & ListBox1.SelectedItem & Chr(34)
             player.Start()
-            Do
-                Dim stderror As System.IO.StreamReader = player.StandardError
-                Dim ErrorOut As String = stderror.ReadToEnd()
-                If ErrorOut.Contains("Invalid data found") Then
-                    MessageBox.Show("Impossible de lire le fichier : " & Path.GetFileName(ListBox1.SelectedItem), "Erreur de lecture", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End If
-            Loop Until player.HasExited = True
+            Dim lecture As New System.Threading.Thread(AddressOf LireErreursLecteur)
+            lecture.IsBackground = True
+            lecture.Start(ListBox1.SelectedItem)
 
         End If
 
+    End Sub
+
+    Private Sub LireErreursLecteur(ByVal fichier As Object)
+        Do
+            Dim stderror As System.IO.StreamReader = player.StandardError
+            Dim ErrorOut As String = stderror.ReadToEnd()
+            If ErrorOut.Contains("Invalid data found") Then
+                MessageBox.Show("Impossible de lire le fichier : " & Path.GetFileName(CStr(fichier)), "Erreur de lecture", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        Loop Until player.HasExited = True
     End Sub
 
 
