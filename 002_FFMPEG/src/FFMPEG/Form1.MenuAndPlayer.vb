@@ -29,7 +29,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub showfolder_click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles showfolder.Click
-        Process.Start(dest.Text)
+        ' dest may also hold an FTP address; a text that cannot be opened is ignored.
+        Try
+            Process.Start(dest.Text)
+        Catch
+        End Try
     End Sub
 
     Private Sub Play_click(sender As Object, e As EventArgs) Handles Play.Click
@@ -92,13 +96,13 @@ Partial Public Class Form1
             Me.Size = Me.MinimumSize
             settings.Enabled = True
             Playlist.Text = "Mode Playlist"
+            ' Tells the BackPlay loop to exit once the killed ffplay returns from WaitForExit.
+            StopPlay = 1
             Try
                 ' The player may not be running, so the exception is ignored.
                 player.Kill()
             Catch
             End Try
-            ' Tells the BackPlay loop to exit once the killed ffplay returns from WaitForExit.
-            StopPlay = 1
             PSong.Enabled = True
             PaSong.Enabled = False
         End If
@@ -176,6 +180,7 @@ Partial Public Class Form1
             player.StartInfo.CreateNoWindow = True
             player.StartInfo.UseShellExecute = False
             player.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            player.StartInfo.RedirectStandardError = False
 
             ' With no selection, iplay keeps its last value, which is 0 after a completed run, so
             ' playback starts at the top.
@@ -212,15 +217,15 @@ Partial Public Class Form1
         If iplay >= 1 Then
             ListBox1.ClearSelected()
 
-            Try
-                player.Kill()
-            Catch
-            End Try
-
             ' Going back two steps is deliberate. Killing ffplay makes WaitForExit return in
             ' BackPlay_DoWork, which then adds 1. For example, on index 3 this sets 1, the loop
             ' raises it to 2, and the previous track plays.
             iplay = iplay - 2
+
+            Try
+                player.Kill()
+            Catch
+            End Try
 
             If BackPlay.IsBusy Then
                 PSong.Enabled = False
@@ -242,8 +247,8 @@ Partial Public Class Form1
 
     Private Sub BackPlay_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackPlay.DoWork
 
-        ' Lets this worker read and change ListBox1 and Playing directly instead of raising
-        ' cross-thread exceptions.
+        ' Lets this worker read ListBox1 and Random directly instead of raising cross-thread
+        ' exceptions; changes to ListBox1 and Playing go through Invoke.
         CheckForIllegalCrossThreadCalls = False
 
         Do
@@ -267,15 +272,18 @@ Partial Public Class Form1
             ' The fade-out starts one second before the end, taken from the first comma-separated
             ' field of duree. For example, "215.4,..." gives st=214.4. Both fades last one second.
             player.StartInfo.Arguments = "-i " & ControlChars.Quote & ListBox1.Items(iplay) & ControlChars.Quote & " -autoexit -nodisp -af " & ControlChars.Quote & "afade=t=in:ss=0:d=1,afade=t=out:st=" & (CDbl(dataduree(0)) - 1) & ":d=1" & ControlChars.Quote
-            ListBox1.ClearSelected()
-            ListBox1.SetSelected(iplay, True)
+            Dim sel As Integer = iplay
+            Me.Invoke(New MethodInvoker(Sub()
+                                            ListBox1.ClearSelected()
+                                            ListBox1.SetSelected(sel, True)
+                                        End Sub))
             player.Start()
 
-            Playing.Text = Path.GetFileName(ListBox1.Items(iplay))
+            Me.Invoke(New MethodInvoker(Sub() Playing.Text = Path.GetFileName(ListBox1.Items(sel))))
 
             player.WaitForExit()
 
-            ' StopPlay is set to 1 only when leaving playlist mode, after the player is killed.
+            ' StopPlay is set to 1 only when leaving playlist mode, before the player is killed.
             ' This makes the loop stop instead of moving to the next track.
             If StopPlay = 1 Then
                 Exit Do
@@ -306,7 +314,7 @@ Partial Public Class Form1
 
             .RestoreDirectory = True
             .Multiselect = True
-            .InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+            .InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             .Title = "Importer les éléments"
             .Filter = "Tous les fichiers|*.*|*.mp3|*.mp3|*.wav|*.wav|*.avi|*.avi|*.mp4|*.mp4|*.mov|*.mov|*.mkv|*.mkv|*.mts|*.mts|*.mxf|*.mxf|*.mpg|*.mpg|*.jpg|*.jpg|*.png|*.png|*.tif|*.tif|*.cr2|*.cr2|*.nef|*.nef"
 
