@@ -77,7 +77,7 @@ Partial Public Class Form1
                         Dim sfd As New SaveFileDialog()
                         sfd.RestoreDirectory = True
                         sfd.ShowHelp = True
-                        sfd.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
                         If (sfd.ShowDialog() = DialogResult.OK) Then
@@ -117,10 +117,9 @@ Partial Public Class Form1
                             Process.Start(dest.Text)
                         ElseIf CheckBox2.Checked = True Then
                             Dim fld As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                            ' From here on, item holds the folder path for the rest of this pass,
-                            ' including what is added to listbox1_itemerr.
-                            item = fld.DirectoryName
-                            Process.Start(item)
+                            ' item keeps the file path for the rest of this pass, including what
+                            ' is added to listbox1_itemerr.
+                            Process.Start(fld.DirectoryName)
                         End If
                         My.Computer.FileSystem.MoveFile(msdir, destchemin, True)
                         My.Computer.FileSystem.DeleteDirectory(dir3, FileIO.DeleteDirectoryOption.DeleteAllContents)
