@@ -34,18 +34,19 @@ Partial Public Class Form1
             Dim ffilename As String = Path.GetFileName(item)
 
             Dim infodirectory As New DirectoryInfo(destination)
-            infodirectory.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destination)
+            infodirectory.CreateSubdirectory(tempname)
             ' The encoder writes into this hidden temp folder, and the result is moved out only
             ' after the encode returns. For item D:\clips\a.mxf with no custom folder, it writes
             ' D:\clips\temp\a.mxf.mov, which becomes D:\clips\a_DNxHD_185_X.mov.
-            Dim ftemp As String = destination & "\temp\"
+            Dim ftemp As String = destination & "\" & tempname & "\"
             Dim directory As New DirectoryInfo(ftemp)
             ' Assigning replaces any existing attributes with Hidden alone.
             directory.Attributes = FileAttributes.Hidden
             Dim finaltemp As String = ftemp & ffilename & ".mov"
             Dim fnamewithoutextension As String = Path.GetFileNameWithoutExtension(ffilename)
             Dim finaldestination As String = destination & "\" & fnamewithoutextension & "_DNxHD_185_X" & ".mov"
-            Dim finaldestination2 As String = destination & "\temp\" & ffilename
+            Dim finaldestination2 As String = ftemp & ffilename
 
             Dim fullTC As String
             ' All four parts must be set. For strings VB treats Nothing and "" as equal, so an
@@ -122,7 +123,7 @@ Partial Public Class Form1
                         Dim save As New SaveFileDialog
                         save.RestoreDirectory = True
                         save.ShowHelp = True
-                        save.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
                         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -160,8 +161,7 @@ Partial Public Class Form1
                         Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim p As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                        item = p.DirectoryName
-                        Process.Start(item)
+                        Process.Start(p.DirectoryName)
                     End If
 
                     ' Overwrite is True because an existing target only gets this far when the
