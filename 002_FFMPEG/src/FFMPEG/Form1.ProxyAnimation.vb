@@ -98,7 +98,7 @@ Partial Public Class Form1
                         Dim save As New SaveFileDialog
                         save.RestoreDirectory = True
                         save.ShowHelp = True
-                        save.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
                         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -134,8 +134,7 @@ Partial Public Class Form1
                     ElseIf CheckBox2.Checked = True Then
                         Dim infohere As IO.FileInfo
                         infohere = My.Computer.FileSystem.GetFileInfo(filepath)
-                        filepath = infohere.DirectoryName
-                        Process.Start(filepath)
+                        Process.Start(infohere.DirectoryName)
                     End If
 
                     ' Overwrite is True here because a "Yes" at the earlier prompt means the
@@ -285,7 +284,7 @@ Partial Public Class Form1
                         Dim save As New SaveFileDialog
                         save.RestoreDirectory = True
                         save.ShowHelp = True
-                        save.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
                         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -313,8 +312,7 @@ Partial Public Class Form1
                     ElseIf CheckBox2.Checked = True Then
                         Dim infohere As IO.FileInfo
                         infohere = My.Computer.FileSystem.GetFileInfo(filepath)
-                        filepath = infohere.DirectoryName
-                        Process.Start(filepath)
+                        Process.Start(infohere.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(destinationfilepath, filenamecleanpath, True)
