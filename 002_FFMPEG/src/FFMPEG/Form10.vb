@@ -42,18 +42,21 @@ Public Class Form10
             Dim sizeInBytes = response0.ContentLength
             response0.Close()
             Dim sizeInMB As Integer = sizeInBytes / 1000000
-            ProgressBar1.Maximum = sizeInBytes
+            Me.Invoke(Sub()
+                          ProgressBar1.Maximum = sizeInBytes
+                          total.Text = "/ " & sizeInMB & " Mo"
+                      End Sub)
             filesize = sizeInBytes
-
-            total.Text = "/ " & sizeInMB & " Mo"
 
         Catch
             Try
                 My.Computer.FileSystem.DeleteFile(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "/" & Form1.downloadfile)
             Catch
             End Try
-            Form1.Show()
-            Me.Close()
+            Me.Invoke(Sub()
+                          Form1.Show()
+                          Me.Close()
+                      End Sub)
             MessageBox.Show("Téléchargement Echoué !", "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
@@ -66,7 +69,8 @@ Public Class Form10
         Dim streamReader As StreamReader = Nothing
 
         Dim r As FtpWebRequest
-        Dim download As FtpWebResponse
+        Dim download As FtpWebResponse = Nothing
+        Try
         r = WebRequest.Create(ftpURI)
         r.Credentials = New NetworkCredential("FTP_USERNAME", "FTP_PASSWORD")
         download = r.GetResponse()
@@ -78,7 +82,6 @@ Public Class Form10
         Dim buffer(1024) As Byte
         Dim bytesRead As Integer
 
-        Try
             Do
                 bytesRead = sourceStream.Read(buffer, 0, buffer.Length)
 
@@ -94,14 +97,17 @@ Public Class Form10
                     End Try
                     MessageBox.Show("Téléchargement Echoué !", "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Application.Restart()
+                    Exit Sub
                 End If
 
                 Dim info1 As FileInfo = New FileInfo(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "/" & Form1.downloadfile)
                 Dim count1 As Integer = info1.Length.ToString / 1000000
                 Dim count As Integer = (100 * info1.Length.ToString) / filesize
-                actual.Text = count1
-                ProgressBar1.Value = info1.Length.ToString
-                Me.Text = count & "% - Mise à jour Shutter Encoder"
+                Me.Invoke(Sub()
+                              actual.Text = count1
+                              ProgressBar1.Value = info1.Length.ToString
+                              Me.Text = count & "% - Mise à jour Shutter Encoder"
+                          End Sub)
 
             Loop
         Catch
@@ -119,6 +125,9 @@ Public Class Form10
             End If
             If Not targetStream Is Nothing Then
                 targetStream.Close()
+            End If
+            If Not download Is Nothing Then
+                download.Close()
             End If
         End Try
     End Sub
@@ -144,6 +153,8 @@ Public Class Form10
                         My.Computer.FileSystem.DeleteFile(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "/" & Form1.downloadfile)
                     Catch
                     End Try
+                    Form1.Show()
+                    MessageBox.Show(ex.Message, "Problème d'installation", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             Else
                 MessageBox.Show("Téléchargement Echoué !", "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
