@@ -521,6 +521,7 @@ Public Class Form2
     End Sub
 
     Private Sub Panel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Panel1.Click
+        If Form1.ListBox1.Items.Count = 0 Then Exit Sub
         Dim proc As New Process
         proc.StartInfo.CreateNoWindow = True
         proc.StartInfo.UseShellExecute = False
@@ -566,9 +567,11 @@ Public Class Form2
                 End If
             End If
         Loop Until proc.HasExited
+        proc.Dispose()
     End Sub
 
     Private Sub Panel2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Panel2.Click
+        If Form1.ListBox1.Items.Count = 0 Then Exit Sub
         Dim croptowrite As String
         Dim sortie As String
         Dim proc As Process
