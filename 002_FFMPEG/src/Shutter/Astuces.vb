@@ -18,6 +18,8 @@ Public Class Astuces
         End If
         News.Text = File.ReadAllText(Application.StartupPath & "\Astuces\" & y & ".txt", System.Text.Encoding.Default)
         AstuceN.Text = "Astuce N° " & y & " sur " & (i - 1)
+        after.Enabled = False
+        before.Enabled = False
         AddNew.RunWorkerAsync()
     End Sub
     Private Sub after_Click(sender As System.Object, e As System.EventArgs) Handles after.Click
@@ -84,7 +86,9 @@ Public Class Astuces
                     files = Astuces.GetFiles()
                     Dim oldFile As FileInfo
                     For Each oldFile In files
-                        IO.File.Delete(oldFile.FullName)
+                        If Val(Path.GetFileNameWithoutExtension(oldFile.Name)) >= Newer Then
+                            IO.File.Delete(oldFile.FullName)
+                        End If
                     Next
                     Dim m As Integer = 0
                     Dim RemoteUri As Uri
@@ -109,7 +113,8 @@ Public Class Astuces
 
                         st = downFtpResp.GetResponseStream()
                         sFileName = LocalUri.LocalPath.ToString()
-                        rs = File.Create(sFileName)
+                        Dim tmpName As String = Path.GetTempFileName()
+                        rs = File.Create(tmpName)
 
                         Dim buffer As Byte() = New Byte(1024) {}
                         Dim bytesRead As Integer
@@ -122,6 +127,8 @@ Public Class Astuces
                                 rs.Write(buffer, 0, bytesRead)
                             End While
                         Catch
+                            rs.Close()
+                            File.Delete(tmpName)
                             Continue Do
                         Finally
                             If Not objReader Is Nothing Then
@@ -135,12 +142,29 @@ Public Class Astuces
                                 rs.Close()
                             End If
                         End Try
+                        File.Copy(tmpName, sFileName, True)
+                        File.Delete(tmpName)
                     Loop Until (m + 1) = Newer
                 End If
             Catch
             End Try
         Catch
         End Try
+    End Sub
+    Private Sub Update_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles AddNew.RunWorkerCompleted
+        If Me.IsDisposed Then
+            Return
+        End If
+        i = New DirectoryInfo(Application.StartupPath & "\Astuces\").GetFiles().Length + 1
+        Dim fields() As String = AstuceN.Text.Split(" "c)
+        Dim y As Integer = CInt(fields(2))
+        If y > i - 1 Then
+            y = 1
+        End If
+        News.Text = File.ReadAllText(Application.StartupPath & "\Astuces\" & y & ".txt", System.Text.Encoding.Default)
+        AstuceN.Text = "Astuce N° " & y & " sur " & (i - 1)
+        after.Enabled = True
+        before.Enabled = True
     End Sub
 End Class
 End Namespace
