@@ -102,6 +102,7 @@ Partial Public Class Form1
 
                             Dim reader As New StreamReader(files(i))
                             Dim texte As String = reader.ReadToEnd
+                            reader.Close()
                             Dim fileText() As String = texte.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
 
                             ComboBox1.Text = fileText(0)
@@ -230,7 +231,7 @@ Code:
 
             My.Computer.Registry.ClassesRoot.CreateSubKey(".enc").SetValue("", ".enc", RegistryValueKind.String)
             My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\shell\open\command").SetValue("", System.Windows.Forms.Application.ExecutablePath & " ""%l"" ", RegistryValueKind.String)
-            My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\DefaultIcon").SetValue("icon", System.Windows.Forms.Application.ExecutablePath)
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".enc\DefaultIcon").SetValue("", System.Windows.Forms.Application.ExecutablePath)
         Catch
         End Try
 
@@ -373,9 +374,12 @@ Code:
             request.KeepAlive = True
             request.Method = WebRequestMethods.Ftp.ListDirectory
             Dim reader As StreamReader = Nothing
+            Dim response As WebResponse = Nothing
+            Dim latest As String = Nothing
 
             Try
-                reader = New StreamReader(request.GetResponse().GetResponseStream())
+                response = request.GetResponse()
+                reader = New StreamReader(response.GetResponseStream())
 
                 While Not reader.EndOfStream
                     fileEntry = reader.ReadLine()
@@ -386,11 +390,14 @@ Code:
                         Dim nom1 As String() = nom.ToLower.Split(CChar("v"))
 
                         Dim upnum As String = IO.Path.GetFileNameWithoutExtension(nom0(1).Replace("ersion", "").Replace(")", ""))
-                        Dim num As String = nom1(1).Replace("ersion", "").Replace(")", "").Replace(".", "")
+                        Dim num As String = nom1(1).Replace("ersion", "").Replace(")", "")
 
-                        downloadfile = fileEntry
+                        If latest Is Nothing OrElse CompareVersions(upnum, latest) > 0 Then
+                            downloadfile = fileEntry
+                            latest = upnum
+                        End If
 
-                        If Int(upnum.Replace(".", "")) > Int(num) Then
+                        If CompareVersions(upnum, num) > 0 Then
                             Dim result As String = MessageBox.Show("Voulez-vous la télécharger ?", "Une nouvelle mise à jour est disponible", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                             If result = 6 Then
                                 startupdate = 1
@@ -402,12 +409,26 @@ Code:
                 End While
 
             Catch
+            Finally
+                If reader IsNot Nothing Then reader.Close()
+                If response IsNot Nothing Then response.Close()
             End Try
 
 
         Catch
         End Try
     End Sub
+
+    Private Shared Function CompareVersions(ByVal a As String, ByVal b As String) As Integer
+        Dim pa As String() = a.Trim().Split("."c)
+        Dim pb As String() = b.Trim().Split("."c)
+        For k As Integer = 0 To Math.Max(pa.Length, pb.Length) - 1
+            Dim va As Integer = If(k < pa.Length, CInt(Val(pa(k))), 0)
+            Dim vb As Integer = If(k < pb.Length, CInt(Val(pb(k))), 0)
+            If va <> vb Then Return va.CompareTo(vb)
+        Next
+        Return 0
+    End Function
 
     Private Sub newversion_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles newversion.RunWorkerCompleted
         If startupdate = 1 Then
