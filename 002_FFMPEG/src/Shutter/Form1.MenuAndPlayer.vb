@@ -53,6 +53,7 @@ Partial Public Class Form1
             objdvd.Kill()
         Catch
         End Try
+        StopPlay = 1
         Try
             player.Kill()
         Catch
@@ -215,7 +216,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub showfolder_click(sender As Object, e As System.EventArgs) Handles showfolder.Click
-        Process.Start(dest.Text)
+        Try
+            Process.Start(dest.Text)
+        Catch
+        End Try
     End Sub
 
     Private Sub Play_click(sender As Object, e As System.EventArgs) Handles Play.Click
@@ -270,12 +274,12 @@ Partial Public Class Form1
             StatusStrip1.Visible = True
             Me.Size = Me.MinimumSize
             Playlist.Text = "Mode Playlist"
+            ' Set before the kill, so the worker stops instead of starting the next item.
+            StopPlay = 1
             Try
                 player.Kill()
             Catch
             End Try
-            ' Set after the kill, so the worker stops instead of starting the next item.
-            StopPlay = 1
             PSong.Enabled = True
             PaSong.Enabled = False
         End If
@@ -374,13 +378,13 @@ Partial Public Class Form1
     Private Sub PrSong_Click(sender As Object, e As EventArgs) Handles PrSong.Click
         If iplay >= 1 Then
             ListBox1.ClearSelected()
+            ' Killing ffplay makes the worker add one to iplay. Going back two therefore replays
+            ' the previous item. The check iplay >= 1 keeps the result at 0 or above.
+            iplay = iplay - 2 'Retour de deux éléments
             Try
                 player.Kill()
             Catch
             End Try
-            ' Killing ffplay makes the worker add one to iplay. Going back two therefore replays
-            ' the previous item. The check iplay >= 1 keeps the result at 0 or above.
-            iplay = iplay - 2 'Retour de deux éléments
             If BackPlay.IsBusy Then
                 PSong.Enabled = False
                 PaSong.Enabled = True
@@ -421,6 +425,7 @@ Boucle:
         player.StartInfo.Arguments = "-i " & """" & ListBox1.Items(iplay) & """" & " -autoexit -nodisp -af " & """" & "afade=t=in:ss=0:d=1,afade=t=out:st=" & waveinfo(0) - 1 & ":d=1" & """"
         ListBox1.ClearSelected()
         ListBox1.SetSelected(iplay, True)
+        player.StartInfo.RedirectStandardError = False
         player.Start()
         Playing.Text = Path.GetFileName(ListBox1.Items(iplay))
         player.WaitForExit()
@@ -444,7 +449,7 @@ Boucle:
         Dim browse As New OpenFileDialog
         browse.RestoreDirectory = True
         browse.Multiselect = True
-        browse.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+        browse.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         browse.Title = "Importer les éléments"
         browse.Filter = "Tous les fichiers|*.*|" & "*.mp3|*.mp3|" & "*.wav|*.wav|" & "*.avi|*.avi|" & "*.mp4|*.mp4|" & "*.mov|*.mov|" & "*.mkv|*.mkv|" & "*.mts|*.mts|" & "*.mxf|*.mxf|" & "*.mpg|*.mpg|" & "*.jpg|*.jpg|" & "*.png|*.png|" _
                     & "*.tif|*.tif|" & "*.cr2|*.cr2|" & "*.nef|*.nef"
