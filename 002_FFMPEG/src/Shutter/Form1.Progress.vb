@@ -91,7 +91,7 @@ Partial Public Class Form1
                 line += sLine & vbCrLf
                 ffmpeg.Text = sLine
                 progress.ReportProgress(0, sLine)
-            Loop Until objProcess.HasExited
+            Loop Until sLine Is Nothing
         End If
         If GetFFMPEG.Checked Then
             ' The writer opens in append mode, so the old log is deleted first. Otherwise each run
@@ -166,9 +166,9 @@ Partial Public Class Form1
                 Dim str() As String = framecplt.Split("f")
                 Dim fps = sx.Substring(sx.IndexOf("fps") + 4)
                 Dim str2() As String = fps.Split("q")
-                ' CDbl follows the current culture. The dot is swapped for a comma so the fps
-                ' value parses where the comma is the decimal separator.
-                Dim stringfps = (str2(0)).Replace(".", ",")
+                ' The fps value is written with a dot, so it is parsed with the invariant culture
+                ' whatever the current culture is.
+                Dim stringfps = Double.Parse(str2(0), System.Globalization.CultureInfo.InvariantCulture)
                 ' The total frame count is estimated at 25 frames per second. For d = 90.5 that is
                 ' 2262.5 frames, so frame 1000 at 50 fps leaves 25.25 seconds.
                 Dim dureefps = (d * 25)
@@ -302,12 +302,13 @@ Partial Public Class Form1
             Dim sReader As StreamReader = objrip.StandardOutput
             Dim sLine As String = sReader.ReadLine
             ffmpeg.Text = sLine
-            ' Returns at once, before the wait, the Close and the cancel reset at the end of the
-            ' function.
+            If sLine Is Nothing Then : Exit Do : End If
+            ' Leaves the loop and goes on to the wait, the Close and the cancel reset at the end
+            ' of the function.
             If sLine.Contains("Muxing: this may take awhile...") Then
                 ProgressBar1.Value = 100
                 Me.Text = ProgressBar1.Value & "% - " & nom
-                Return 0
+                Exit Do
             End If
             ' Lines containing "Searching" are ignored.
             If Not sLine.Contains("Searching") Then
@@ -369,6 +370,7 @@ Partial Public Class Form1
             Dim sReader As StreamReader = objripcd.StandardError
             Dim sLine As String = sReader.ReadLine
             ffmpeg.Text = sLine
+            If sLine Is Nothing Then : Exit Do : End If
             ' The track count is the text between the second colon and the next comma.
             If sLine.Contains("tracks:") Then
                 Dim str() As String = sLine.Split(":")
@@ -377,7 +379,7 @@ Partial Public Class Form1
             End If
         Loop Until tracks <> Nothing
         ' The process is killed once the count is read; its remaining output is not needed.
-        objripcd.Kill()
+        If tracks <> Nothing Then : objripcd.Kill() : End If
         objripcd.WaitForExit()
         cancel.Enabled = False
 
@@ -394,19 +396,19 @@ Partial Public Class Form1
         'Lecture du Process en direct
         cancel.Enabled = True
         Dim sLine As String
-        Dim cpt As Integer
+        Dim cpt As Integer = 1
         Dim ct As String
         Do
             Dim sReader As StreamReader = objripcd.StandardError
             sLine = sReader.ReadLine
             ffmpeg.Text = sLine
+            If sLine Is Nothing Then : Exit Do : End If
             If sLine.Contains("%") Then
                 Dim sx = sLine.Split("%")
                 Dim y As String = Int(sx(0) / tracks)
 
                 ProgressBar1.Value = sx(0)
                 If sx(0) = 100 Then
-                    cpt = 1
                     cpt += 1
                     If cpt < 10 Then
                         ct = "0" & cpt
@@ -618,6 +620,7 @@ Partial Public Class Form1
                 Dim sReader As StreamReader = objweb.StandardOutput
                 Dim sLine As String = sReader.ReadLine
                 ffmpeg.Text = sLine
+                If sLine Is Nothing Then : Exit Do : End If
                 If cancelled Then : Exit Do : End If
                 ' GetExtension returns "" for a line without an extension, and "" equals Nothing.
                 ' Reading therefore goes on until a line with an extension.
@@ -633,12 +636,13 @@ Partial Public Class Form1
         'récupère le début du titre avec la ref en ext pour ensuite activer la lecture de la sortie standard
 
         objweb.Start() 'démarrage
-        ' webname is not cleared here, so a value left from an earlier call ends the loop after
-        ' one line.
+        ' webname is cleared here, so a value left from an earlier call does not end the loop.
         If cancelled = False Then
+            webname = Nothing
             Do
                 Dim sReader As StreamReader = objweb.StandardOutput
                 Dim sLine As String = sReader.ReadLine
+                If sLine Is Nothing Then : Exit Do : End If
                 ' The first non-empty output line plus the extension found by dloadtitle gives
                 ' webname.
                 If sLine <> Nothing Then : webname = sLine & webnameext : End If
