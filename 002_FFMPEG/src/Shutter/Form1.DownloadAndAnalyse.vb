@@ -69,7 +69,9 @@ Partial Public Class Form1
                         Else
                             tempso = word(0).Replace("TA", "") & "min "
                         End If
-                        tempsrestant.Text = "Temps restant : " & tempso & word(1) & "s"
+                        If word.Length > 1 Then
+                            tempsrestant.Text = "Temps restant : " & tempso & word(1) & "s"
+                        End If
                     End If
                 End If
             Loop While Not objweb.HasExited
