@@ -21,8 +21,6 @@ Public Class Form10
 
     Private Sub download_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles download.DoWork
 
-        Control.CheckForIllegalCrossThreadCalls = False
-
         Dim mySize As Int32
 
         Try
@@ -43,10 +41,12 @@ Public Class Form10
 
             mySize = size / 1000000
 
-            Me.ProgressBar1.Maximum = size
             filesize = size
 
-            Me.total.Text = "/ " & mySize & " Mo"
+            Me.Invoke(New MethodInvoker(Sub()
+                                            Me.ProgressBar1.Maximum = size
+                                            Me.total.Text = "/ " & mySize & " Mo"
+                                        End Sub))
         Catch
 
             Try
@@ -54,8 +54,10 @@ Public Class Form10
             Catch
             End Try
 
-            Form1.Show()
-            Me.Close()
+            Me.Invoke(New MethodInvoker(Sub()
+                                            Form1.Show()
+                                            Me.Close()
+                                        End Sub))
             MessageBox.Show("Téléchargement Echoué !", "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
@@ -75,18 +77,19 @@ Public Class Form10
         Dim credential As New NetworkCredential("FTP_USER", "FTP_PASSWORD")
         request.Credentials = credential
 
-        Dim download As FtpWebResponse = request.GetResponse()
-
-        responseStream = download.GetResponseStream()
-
-        localDestination = destination_uri.LocalPath.ToString
-
-        fileStream = File.Create(localDestination)
-
+        Dim download As FtpWebResponse = Nothing
         Dim streamSize As Int32
         Dim buffer(1024) As Byte
 
         Try
+            download = request.GetResponse()
+
+            responseStream = download.GetResponseStream()
+
+            localDestination = destination_uri.LocalPath.ToString
+
+            fileStream = File.Create(localDestination)
+
             Do
                 streamSize = responseStream.Read(buffer, 0, buffer.Length)
                 If streamSize = 0 Then
@@ -102,13 +105,16 @@ Public Class Form10
                         End Try
                         MessageBox.Show("Téléchargement Echoué !", "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Application.Restart()
+                        Exit Sub
                     End If
                     myDestination = New FileInfo(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "/" & Form1.downloadfile)
                     mySize = myDestination.Length.ToString() / 1000000
                     percentage = 100.0 * myDestination.Length.ToString() / filesize
-                    Me.actual.Text = mySize
-                    Me.ProgressBar1.Value = myDestination.Length.ToString()
-                    Me.Text = percentage & "% - Mise à jour Shutter Encoder"
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    Me.actual.Text = mySize
+                                                    Me.ProgressBar1.Value = myDestination.Length.ToString()
+                                                    Me.Text = percentage & "% - Mise à jour Shutter Encoder"
+                                                End Sub))
                 End If
             Loop
         Catch
@@ -127,6 +133,9 @@ Public Class Form10
             End If
             If Not fileStream Is Nothing Then
                 fileStream.Close()
+            End If
+            If Not download Is Nothing Then
+                download.Close()
             End If
         End Try
 
@@ -157,6 +166,8 @@ Public Class Form10
                     End If
 
                 Catch ex As Exception
+                    Form1.Show()
+                    MessageBox.Show(ex.Message, "Problème de téléchargement", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Try
                         My.Computer.FileSystem.DeleteFile(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "/" & Form1.downloadfile)
                     Catch
