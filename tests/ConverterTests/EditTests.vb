@@ -16,6 +16,8 @@ Public Class EditTests
             For n = 1 To 100 : points.précédente.PerformClick() : Next
             For n = 1 To 12 : points.suivante.PerformClick() : Next
             points.sortie.Checked = True
+            Ui.WaitFor(Function() points.précédente2.Visible AndAlso Not points.suivante2.Enabled)
+            For n = 1 To 100 : points.précédente2.PerformClick() : Next
             Ui.WaitFor(Function() points.suivante2.Enabled)
             For n = 1 To 50 : points.suivante2.PerformClick() : Next
             points.Full.PerformClick()

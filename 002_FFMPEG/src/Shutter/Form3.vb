@@ -244,25 +244,25 @@ Public Class Form3
         ' Out-point fields are rewritten only once a movie with a length is loaded.
         If QTplayer.Movie.Duration <> 0 Then
             tempsfin()
-            If Int((TrackBar2.Value * 10000) / 3600) Mod 60 < 10 Then
-                sh.Text = "0" & Int((TrackBar2.Value * 10000) / 3600) Mod 60
+            If Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 3600) Mod 60 < 10 Then
+                sh.Text = "0" & Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 3600) Mod 60
             Else
-                sh.Text = Int((TrackBar2.Value * 10000) / 3600) Mod 60
+                sh.Text = Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 3600) Mod 60
             End If
-            If Int(TrackBar2.Value * 10000 / 60) Mod 60 < 10 Then
-                smin.Text = "0" & Int(TrackBar2.Value * 10000 / 60) Mod 60
+            If Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 60) Mod 60 < 10 Then
+                smin.Text = "0" & Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 60) Mod 60
             Else
-                smin.Text = Int(TrackBar2.Value * 10000 / 60) Mod 60
+                smin.Text = Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale / 60) Mod 60
             End If
-            If Int(TrackBar2.Value * 10000) Mod 60 < 10 Then
-                ssec.Text = "0" & Int(TrackBar2.Value * 10000) Mod 60
+            If Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale) Mod 60 < 10 Then
+                ssec.Text = "0" & Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale) Mod 60
             Else
-                ssec.Text = Int(TrackBar2.Value * 10000) Mod 60
+                ssec.Text = Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale) Mod 60
             End If
-            If Int(TrackBar2.Value * 10000 * 25) Mod 25 < 10 Then
-                sframe.Text = "0" & Int(TrackBar2.Value * 10000 * 25) Mod 25
+            If Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale * 25) Mod 25 < 10 Then
+                sframe.Text = "0" & Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale * 25) Mod 25
             Else
-                sframe.Text = Int(TrackBar2.Value * 10000 * 25) Mod 25
+                sframe.Text = Int(TrackBar2.Value * 10000 / QTplayer.Movie.TimeScale * 25) Mod 25
             End If
         End If
     End Sub
@@ -436,7 +436,7 @@ Public Class Form3
         If sortie.Checked And IsNumeric(sh.Text) And IsNumeric(smin.Text) And IsNumeric(ssec.Text) And IsNumeric(sframe.Text) Then
             tempfin = (sh.Text * 3600) + (smin.Text * 60) + (ssec.Text) + (sframe.Text * 0.04)
         Else
-            tempfin = temp3 + (iframeend * 0.04)
+            tempfin = Int(temp3) + (iframeend * 0.04)
         End If
         Dim total As String = tempfin - tempdebut
         Dim frame As Integer = total * 25 Mod 25
@@ -545,7 +545,7 @@ Public Class Form3
                 If fh.Text < 10 Then
                     length1 = "0" & fh.Text
                 Else
-                    length1 = sh.Text
+                    length1 = fh.Text
                 End If
                 If fmin.Text < 10 Then
                     length2 = "0" & fmin.Text
@@ -829,7 +829,7 @@ Public Class Form3
             If Form1.ComboBox1.Text <> "DVD RIP" Then
                 QTplayer2.URL = TextBox1.Text
                 TrackBar2.Value = TrackBar2.Maximum
-                QTplayer2.Movie.Time = TrackBar2.Value / 10000
+                QTplayer2.Movie.Time = TrackBar2.Value * 10000
                 QTplayer2.Visible = True
                 play2.Visible = True
                 précédente2.Visible = True
@@ -988,7 +988,7 @@ Public Class Form3
                 If fh.Text < 10 Then
                     length1 = "0" & fh.Text
                 Else
-                    length1 = sh.Text
+                    length1 = fh.Text
                 End If
                 If fmin.Text < 10 Then
                     length2 = "0" & fmin.Text
