@@ -14,10 +14,10 @@ Public Class Form9
         Dim limit As String = Form1.tracks
         Me.ComboBox1.Items.Add("Tous")
 
-        Do
+        Do Until increment = limit
             increment = increment + 1
             Me.ComboBox1.Items.Add(increment)
-        Loop Until increment = limit
+        Loop
     End Sub
 
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
