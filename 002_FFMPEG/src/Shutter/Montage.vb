@@ -109,6 +109,7 @@ Public Class Montage
                 Form1.ComboBox1.Enabled = True
                 Form1.demarrer.Enabled = True
                 Me.Close()
+                Exit Sub
             End If
 
             Dim i As Integer
@@ -154,7 +155,7 @@ Public Class Montage
             Dim ffmpeg As String = " -threads 8" & " -i " & Chr(34) & element & Chr(34) & " -q:v 1 -s 177x100 -r 1 -an -y " & Chr(34) & workflow & "\Thumbnails\" & Path.GetFileNameWithoutExtension(element) & ".jpg" & Chr(34)
             Form1.objProcess.StartInfo.Arguments = ffmpeg
             Form1.start()
-            Loading.Value += 1
+            Loading.Invoke(New MethodInvoker(Sub() Loading.Value += 1))
         Next
     End Sub
 
@@ -169,6 +170,7 @@ Public Class Montage
 
             Dim a As Integer
             Thumbnails.Clear()
+            imageListLargeThumbs.Images.Clear()
             ' Width is twice the slider value and height is width / 1.77, rounded by CInt. A value
             ' of 50 gives 100×56, 100 gives 200×113, and 1 gives 2×1.
             imageListLargeThumbs.ImageSize = New Size(SetSize.Value * 2, CInt(SetSize.Value * 2 / 1.77))
@@ -185,7 +187,7 @@ Public Class Montage
                 For Each element2 As String In listfile
                     If Path.GetFileNameWithoutExtension(element1) = Path.GetFileNameWithoutExtension(element2) Then
                         Thumbnails.Items.Add(New ListViewItem(New String() {Path.GetFileName(element2)}, a))
-                        imageListLargeThumbs.Images.Add(Path.GetFileName(element1), Image.FromFile(element1))
+                        imageListLargeThumbs.Images.Add(Path.GetFileName(element1), LoadThumb(element1))
                         a += 1
                         Exit For
                     End If
@@ -204,6 +206,12 @@ Public Class Montage
         Return 0
     End Function
 
+
+    Private Function LoadThumb(ByVal file As String) As Image
+        Using img As Image = Image.FromFile(file)
+            Return New Bitmap(img)
+        End Using
+    End Function
 
     Private Sub Thumbnails_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Thumbnails.MouseDoubleClick
         If Thumbnails.SelectedItems.Count > 0 Then
@@ -229,8 +237,8 @@ Public Class Montage
 
                     Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(item)}, a))
                     If item.Contains("_coupe_") Then
-                        imageListLargeSeq.Images.Add(Path.GetFileName(item), Image.FromFile(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(item) & ".jpg"))
-                    Else : imageListLargeSeq.Images.Add(Path.GetFileName(item), Image.FromFile(item.Replace(Path.GetExtension(item), ".jpg")))
+                        imageListLargeSeq.Images.Add(Path.GetFileName(item), LoadThumb(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(item) & ".jpg"))
+                    Else : imageListLargeSeq.Images.Add(Path.GetFileName(item), LoadThumb(item.Replace(Path.GetExtension(item), ".jpg")))
                     End If
 
 
@@ -334,7 +342,7 @@ Public Class Montage
                 For Each element1 As String In Seqfiles
 
                     For Each element2 As String In ajout
-                        If Path.GetFileNameWithoutExtension(element2) = Path.GetFileNameWithoutExtension(element1 & "_coupe_" & Render) Then
+                        If Path.GetFileNameWithoutExtension(element2) = Path.GetFileNameWithoutExtension(element1) & "_coupe_" & Render Then
                             add = False
                         End If
                     Next
@@ -364,7 +372,7 @@ Public Class Montage
                 imageListLargeView.ImageSize = New Size(177, 100)
                 For Each coupe As String In Seqfiles
                     Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(coupe)}, a))
-                    imageListLargeView.Images.Add(Path.GetFileName(coupe), Image.FromFile(coupe.Replace(Path.GetExtension(coupe), ".jpg")))
+                    imageListLargeView.Images.Add(Path.GetFileName(coupe), LoadThumb(coupe.Replace(Path.GetExtension(coupe), ".jpg")))
                     a += 1
                 Next
 
@@ -496,10 +504,11 @@ Public Class Montage
         Else
             audio2 = Nothing
         End If
-        Dim Playback As String = " -threads 8" & " -autoexit" & " -f" & " concat" & " -i " & noson & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & audio2 & " -acodec copy" & " -vcodec copy" & " " & Chr(34) & workflow & "\Rendus\" & "Video" & Path.GetExtension(ToRead) & Chr(34)
+        Dim Playback As String = " -threads 8" & " -f" & " concat" & " -i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & audio2 & " " & noson & " -acodec copy" & " -vcodec copy" & " " & Chr(34) & workflow & "\Rendus\" & "Video" & Path.GetExtension(ToRead) & Chr(34)
         Form1.objProcess.StartInfo.Arguments = Playback
         Form1.start()
 
+        PlayFilm.StartInfo.Arguments = " -autoexit " & Chr(34) & workflow & "\Rendus\" & "Video" & Path.GetExtension(ToRead) & Chr(34)
         PlayFilm.Start()
         PlayFilm.WaitForExit()
 
@@ -538,7 +547,7 @@ Public Class Montage
                     End If
                 Next
 
-                seqwriter.Write("file " & Chr(39) & workflow & "\Rendus\" & Path.GetFileName(item.Text) & Path.GetExtension(ToRead) & Chr(39) & vbCrLf)
+                seqwriter.Write("file " & Chr(39) & workflow & "\Rendus\" & Path.GetFileName(item.Text) & Chr(39) & vbCrLf)
             Else
                 For Each element As String In Form1.ListBox1.Items
                     If Path.GetFileName(element) = item.Text Then
@@ -556,7 +565,7 @@ Public Class Montage
             Dim audioseq As New StreamWriter(workflow & "\Audio.txt")
             For Each music As String In Musiques.Items
                 If music.Contains("_coupe_") Then
-                    audioseq.Write("file " & Chr(39) & workflow & "\Rendus\" & Path.GetFileName(music) & Path.GetExtension(ToRead) & Chr(39) & vbCrLf)
+                    audioseq.Write("file " & Chr(39) & workflow & "\Rendus\" & Path.GetFileName(music) & Chr(39) & vbCrLf)
                 Else
                     For Each element As String In Form1.ListBox1.Items
                         If Path.GetFileName(element) = music Then
@@ -583,7 +592,7 @@ Public Class Montage
         Dim audio2 As String
 
         If Audio.Checked = True Then
-            audio2 = " -i " & Chr(34) & workflow & "\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
+            audio2 = " -i " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
 
             Dim bef As String = " -threads 8" & " -f concat" & " -i " & Chr(34) & workflow & "\Audio.txt" & Chr(34) & " -acodec copy" & " -c copy" & " -y " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34)
             Form1.objProcess.StartInfo.Arguments = bef
@@ -593,7 +602,7 @@ Public Class Montage
         End If
 
 
-        Dim exportargs As String = " -threads 8" & " -f concat" & " -i " & noson & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & audio2 & " -vcodec qtrle -pix_fmt yuv422p10" & " " & Chr(34) & workflow & "\Export.mov" & Chr(34)
+        Dim exportargs As String = " -threads 8" & " -f concat" & " -i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & audio2 & " " & noson & " -vcodec qtrle -pix_fmt yuv422p10 -y" & " " & Chr(34) & workflow & "\Export.mov" & Chr(34)
         Form1.objProcess.StartInfo.Arguments = exportargs
         Form1.Show()
         Form1.ProgressBar2.Show()
@@ -647,10 +656,10 @@ Public Class Montage
             Else
                 ' Without an initializer, x is not reset on each pass of the For Each. It counts
                 ' the audio sources met so far and pairs the n-th audio source with the n-th entry
-                ' of Musiques. If Musiques holds fewer entries than there are audio sources,
-                ' Item(x) throws and is not caught.
+                ' of Musiques. An audio source with no matching entry in Musiques is written as
+                ' it is.
                 Dim x As Integer
-                If Musiques.Items.Item(x) = Path.GetFileName(element3) Then
+                If x >= Musiques.Items.Count OrElse Musiques.Items.Item(x) = Path.GetFileName(element3) Then
                     sav.WriteLine("Source : " & element3)
                 Else
                     sav.WriteLine("Source : " & (workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(Musiques.Items.Item(x)) & Path.GetExtension(element3)))
@@ -724,7 +733,7 @@ Public Class Montage
 
             Next
             Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(element1)}, i))
-            imageListLargeView.Images.Add(Path.GetFileName(element1), Image.FromFile(element1.Replace(Path.GetExtension(element1), ".jpg")))
+            imageListLargeView.Images.Add(Path.GetFileName(element1), LoadThumb(element1.Replace(Path.GetExtension(element1), ".jpg")))
 
             i += 1
         Next
