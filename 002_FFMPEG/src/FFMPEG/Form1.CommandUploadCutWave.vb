@@ -133,7 +133,7 @@ Partial Public Class Form1
 
                         SaveFileDialog1.RestoreDirectory = True
                         SaveFileDialog1.ShowHelp = True
-                        SaveFileDialog1.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
@@ -386,7 +386,7 @@ Partial Public Class Form1
 
                         SaveFileDialog1.RestoreDirectory = True
                         SaveFileDialog1.ShowHelp = True
-                        SaveFileDialog1.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
@@ -559,7 +559,7 @@ Partial Public Class Form1
 
                         SaveFileDialog1.RestoreDirectory = True
                         SaveFileDialog1.ShowHelp = True
-                        SaveFileDialog1.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 

@@ -284,7 +284,7 @@ Partial Public Class Form1
                         Dim save As New SaveFileDialog
                         save.RestoreDirectory = True
                         save.ShowHelp = True
-                        save.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
                         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -425,7 +425,7 @@ Partial Public Class Form1
                         Dim save As New SaveFileDialog
                         save.RestoreDirectory = True
                         save.ShowHelp = True
-                        save.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
                         If save.ShowDialog() = Windows.Forms.DialogResult.OK Then

@@ -290,7 +290,7 @@ Partial Public Class Form1
                         Dim selectcodepath As SaveFileDialog = New SaveFileDialog
                         selectcodepath.RestoreDirectory = True
                         selectcodepath.ShowHelp = True
-                        selectcodepath.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        selectcodepath.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         selectcodepath.Title = "Sauvegarde fichier"
                         selectcodepath.Filter = "Tous les fichiers|*.*"
                         If selectcodepath.ShowDialog = DialogResult.OK Then

@@ -273,7 +273,7 @@ Partial Public Class Form1
                 Dim sfd As SaveFileDialog = New SaveFileDialog()
                 sfd.RestoreDirectory = True
                 sfd.ShowHelp = True
-                sfd.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                 sfd.Title = "Sauvegarde fichier"
                 sfd.Filter = "Tous les fichiers|*.*"
                 Dim destination As String

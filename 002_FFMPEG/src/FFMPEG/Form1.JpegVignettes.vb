@@ -170,7 +170,7 @@ Partial Public Class Form1
                         Dim SaveFileDialog As New System.Windows.Forms.SaveFileDialog
                         SaveFileDialog.RestoreDirectory = True
                         SaveFileDialog.ShowHelp = True
-                        SaveFileDialog.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
                         If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -355,7 +355,7 @@ Partial Public Class Form1
                         Dim SaveFileDialog As New System.Windows.Forms.SaveFileDialog
                         SaveFileDialog.RestoreDirectory = True
                         SaveFileDialog.ShowHelp = True
-                        SaveFileDialog.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
                         If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then

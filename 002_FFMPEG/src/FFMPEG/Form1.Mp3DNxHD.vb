@@ -261,7 +261,7 @@ Partial Public Class Form1
                         Dim sfd As New SaveFileDialog()
                         sfd.RestoreDirectory = True
                         sfd.ShowHelp = True
-                        sfd.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
                         If (sfd.ShowDialog() = DialogResult.OK) Then
@@ -412,7 +412,7 @@ Partial Public Class Form1
                         Dim sfd As New SaveFileDialog()
                         sfd.RestoreDirectory = True
                         sfd.ShowHelp = True
-                        sfd.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+                        sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
                         If (sfd.ShowDialog() = DialogResult.OK) Then

@@ -43,7 +43,7 @@ Partial Public Class Form1
             Dim dlg As New SaveFileDialog
             dlg.RestoreDirectory = True
             dlg.ShowHelp = True
-            dlg.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+            dlg.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             dlg.Title = "Sauvegarde fichier"
             dlg.Filter = "Tous les fichiers|*.*"
 
@@ -517,7 +517,7 @@ Partial Public Class Form1
         dlg.Reset()
         dlg.RestoreDirectory = True
         dlg.ShowHelp = True
-        dlg.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+        dlg.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         dlg.Title = "Créer une archive ZIP"
         dlg.Filter = "Tous les fichiers|*.*"
 

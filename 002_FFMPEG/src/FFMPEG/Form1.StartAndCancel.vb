@@ -300,7 +300,7 @@ Partial Public Class Form1
             ' shown.
             Dim FolderBrowserDialog1 As New FolderBrowserDialog
             FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.Desktop
-            FolderBrowserDialog1.SelectedPath = "C:\Documents and settings\%username%\Bureau"
+            FolderBrowserDialog1.SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             FolderBrowserDialog1.Description = "Choisir dossier de destination"
             If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 dest.Text = FolderBrowserDialog1.SelectedPath

@@ -87,7 +87,7 @@ Public Class Montage
         If ask = True Then
             Dim folderBrowserDialog1 As New FolderBrowserDialog
             folderBrowserDialog1.RootFolder = Environment.SpecialFolder.Desktop
-            folderBrowserDialog1.SelectedPath = "C:\Documents and settings\%username%\Bureau"
+            folderBrowserDialog1.SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             folderBrowserDialog1.Description = "Choisir un lieu de travail"
             If folderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' CreateDirectory does not fail when the folder already exists, so reusing a work

@@ -94,7 +94,7 @@ Public Class Montage
         If ask = True Then
             Dim filedialog As New FolderBrowserDialog
             filedialog.RootFolder = Environment.SpecialFolder.Desktop
-            filedialog.SelectedPath = "C:\Documents and settings\%username%\Bureau"
+            filedialog.SelectedPath = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             filedialog.Description = "Choisir un lieu de travail"
             If filedialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' All files live under <chosen folder>\Montage. Thumbnails holds the source

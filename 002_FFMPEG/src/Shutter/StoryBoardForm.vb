@@ -272,7 +272,7 @@ Public Class StoryBoardForm
         Dim SaveFileDialog1 As New SaveFileDialog
         SaveFileDialog1.RestoreDirectory = True
         SaveFileDialog1.ShowHelp = True
-        SaveFileDialog1.InitialDirectory = "C:\Documents and settings\%username%\Bureau"
+        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         SaveFileDialog1.Title = "Sauvegarde StoryBoard"
         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
