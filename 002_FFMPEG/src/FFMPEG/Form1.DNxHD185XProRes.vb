@@ -314,8 +314,7 @@ Partial Public Class Form1
                         Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim p As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                        item = p.DirectoryName
-                        Process.Start(item)
+                        Process.Start(p.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(finaltemp, finaldestination, True)
@@ -455,8 +454,7 @@ Partial Public Class Form1
                         Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim p As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                        item = p.DirectoryName
-                        Process.Start(item)
+                        Process.Start(p.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(finaltemp, finaldestination, True)

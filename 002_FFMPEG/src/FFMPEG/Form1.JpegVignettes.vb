@@ -380,8 +380,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim pathfichier As FileInfo = My.Computer.FileSystem.GetFileInfo(line)
-                        line = pathfichier.DirectoryName
-                        System.Diagnostics.Process.Start(line)
+                        System.Diagnostics.Process.Start(pathfichier.DirectoryName)
                     End If
 
                     My.Computer.FileSystem.MoveFile(outq, destfile, True)

@@ -288,8 +288,7 @@ Partial Public Class Form1
                             Process.Start(dest.Text)
                         ElseIf CheckBox2.Checked = True Then
                             Dim fld As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                            item = fld.DirectoryName
-                            Process.Start(item)
+                            Process.Start(fld.DirectoryName)
                         End If
                         My.Computer.FileSystem.MoveFile(msdir, destchemin, True)
                         My.Computer.FileSystem.DeleteDirectory(dir3, FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -439,8 +438,7 @@ Partial Public Class Form1
                             Process.Start(dest.Text)
                         ElseIf CheckBox2.Checked = True Then
                             Dim fld As FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                            item = fld.DirectoryName
-                            Process.Start(item)
+                            Process.Start(fld.DirectoryName)
                         End If
                         My.Computer.FileSystem.MoveFile(msdir, destchemin, True)
                         My.Computer.FileSystem.DeleteDirectory(dir3, FileIO.DeleteDirectoryOption.DeleteAllContents)

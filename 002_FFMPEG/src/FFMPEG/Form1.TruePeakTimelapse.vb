@@ -434,8 +434,7 @@ suite:
 
                 Dim opento As FileInfo
                 opento = My.Computer.FileSystem.GetFileInfo(newName)
-                newName = opento.DirectoryName
-                Process.Start(newName)
+                Process.Start(opento.DirectoryName)
 
             End If
 

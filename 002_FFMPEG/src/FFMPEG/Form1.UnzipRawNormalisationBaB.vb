@@ -199,8 +199,7 @@ Partial Public Class Form1
                         System.Diagnostics.Process.Start(dest.Text)
                     ElseIf CheckBox2.Checked = True Then
                         Dim source As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(item)
-                        item = source.DirectoryName
-                        System.Diagnostics.Process.Start(item)
+                        System.Diagnostics.Process.Start(source.DirectoryName)
                     End If
 
                     ProgressBar1.Value += 1
