@@ -321,13 +321,12 @@ Partial Public Class Form1
                 ffmpeg.Text = titre
                 If titre <> Nothing Then
 
-                    ' A line such as "[download]  45.3% of ... ETA 01:23" gives "45,3" after the
-                    ' replacements. Assigning it to the Integer parses it in the current culture,
-                    ' where the comma is the decimal sign in French.
+                    ' A line such as "[download]  45.3% of ... ETA 01:23" gives 45.3, read with the
+                    ' decimal point whatever the current culture, and 45 in the Integer.
                     If titre.Contains("ETA") Then
                         Dim str As String = titre
                         Dim init As String() = str.Split("%"c)
-                        pourcentage = init(0).Replace("[download]", "").Replace(".", ",")
+                        pourcentage = Double.Parse(init(0).Replace("[download]", ""), Globalization.CultureInfo.InvariantCulture)
                         ProgressBar1.Value = pourcentage
                         Me.Text = pourcentage & "% - " & nom
                         'Temps restant'
@@ -379,7 +378,7 @@ Partial Public Class Form1
                 ' The gain is the target (first word of ComboBox2) minus the measured value; a
                 ' "-23" target with "-18.5 LUFS" measured gives -4.5. It is computed only during
                 ' normalisation.
-                volume = CDbl(truc3(0)) - CDbl(truc1(0).Replace("LUFS", "").Replace(" ", "").Replace(".", ","))
+                volume = CDbl(truc3(0)) - Double.Parse(truc1(0).Replace("LUFS", "").Replace(" ", ""), Globalization.CultureInfo.InvariantCulture)
             End If
             analyselufs = "Loudness : " & truc1(0)
             analysedbfs = "True Peak : " & truc2(0)

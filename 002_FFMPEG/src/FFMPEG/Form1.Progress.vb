@@ -168,9 +168,8 @@ Partial Public Class Form1
                 Dim ffps() As String = framer.Split("f")
                 Dim fpsr As String = output.Substring(output.IndexOf("fps") + 4)
                 Dim fps() As String = fpsr.Split("q")
-                ' The decimal point becomes a comma so the string converts under a comma-decimal
-                ' culture.
-                Dim fpsreplace As String = fps(0).Replace(".", ",")
+                ' ffmpeg writes the rate with a decimal point, whatever the current culture.
+                Dim fpsreplace As Double = Double.Parse(fps(0), Globalization.CultureInfo.InvariantCulture)
                 Dim eta As Double
                 ' The frame total assumes 25 fps. With j = 125.02, total = 3125.5. At frame 1634
                 ' and 16 fps, eta = 93.2 s, which shows as "1min 33s".
