@@ -10,10 +10,10 @@ Public Class Form9
         Dim i As String = 0
         Dim number_tracks As String = Form1.tracks
         ComboBox1.Items.Add("Tous")
-        Do
+        Do Until i = number_tracks
             i = i + 1
             ComboBox1.Items.Add(i)
-        Loop Until i = number_tracks
+        Loop
     End Sub
 
     Private Sub OK_Click(sender As System.Object, e As System.EventArgs) Handles OK.Click
