@@ -185,6 +185,7 @@ Partial Public Class Form1
             If ext = ".enc" Then
                 Dim reader As StreamReader = New StreamReader(ListeFichier(n))
                 Dim text() As String = reader.ReadToEnd().Split(New String() {vbCrLf}, StringSplitOptions.None)
+                reader.Close()
                 ComboBox1.Text = text(0)
                 inpoint = text(1)
                 codeEXT = text(2)
