@@ -333,10 +333,13 @@ Partial Public Class Form1
                         Dim init2 As String() = titre.Split("E"c)
                         Dim tempsrest As String() = init2(1).Split(":"c)
                         tempsrestant.Visible = True
-                        If tempsrest(0).Contains("00") Then
-                            tempsrestant.Text = "Temps restant : " & Nothing & tempsrest(1) & "s"
-                        Else
-                            tempsrestant.Text = "Temps restant : " & tempsrest(0).Replace("TA", "") & "min " & tempsrest(1) & "s"
+                        ' "ETA Unknown" has no seconds to show.
+                        If tempsrest.Length > 1 Then
+                            If tempsrest(0).Contains("00") Then
+                                tempsrestant.Text = "Temps restant : " & Nothing & tempsrest(1) & "s"
+                            Else
+                                tempsrestant.Text = "Temps restant : " & tempsrest(0).Replace("TA", "") & "min " & tempsrest(1) & "s"
+                            End If
                         End If
                     End If
                 End If
