@@ -56,11 +56,12 @@ Partial Public Class Form1
             End If
             selectfile = Path.GetFileName(itm)
             di = New DirectoryInfo(destfolder)
-            ' CreateSubdirectory leaves an existing temp folder in place. Output only gets its
+            ' The work folder takes a name that no folder there has yet. Output only gets its
             ' final name through the move after the encoder returns, so an interrupted run leaves
             ' nothing under the destination name.
-            di.CreateSubdirectory("temp")
-            tmpfolderpath = destfolder & "\" & "temp\"
+            Dim tempname As String = TempFolderName(destfolder)
+            di.CreateSubdirectory(tempname)
+            tmpfolderpath = destfolder & "\" & tempname & "\"
             dirInfo = New DirectoryInfo(tmpfolderpath)
             dirInfo.Attributes = FileAttributes.Hidden
             ' Example: item D:\clips\a.mov with ".mp4" chosen gives the temp output
@@ -71,7 +72,7 @@ Partial Public Class Form1
             destination = destfolder & "\" & destnamewithoutext & ComboBox2.Text
             ' Same temp path but without the extension. The command line appends ComboBox2.Text to
             ' it, so the encoder writes exactly to destname, which the move below expects.
-            encode2 = destfolder & "\" & "temp\" & selectfile
+            encode2 = destfolder & "\" & tempname & "\" & selectfile
             ' The timecode is added only when all four parts are set; an empty part counts as
             ' unset. Example: 10, 00, 00, 00 gives "-timecode 10:00:00:00 ".
             If Form2.btimecode1 <> Nothing And Form2.btimecode2 <> Nothing And Form2.btimecode3 <> Nothing And Form2.btimecode4 <> Nothing Then
@@ -328,9 +329,10 @@ Partial Public Class Form1
             End If
             selectfile = Path.GetFileName(item)
             di = New DirectoryInfo(destfolder)
-            di.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destfolder)
+            di.CreateSubdirectory(tempname)
 
-            tmpfolderpath = destfolder & "\" & "temp\"
+            tmpfolderpath = destfolder & "\" & tempname & "\"
             dirInfo = New DirectoryInfo(tmpfolderpath)
             dirInfo.Attributes = FileAttributes.Hidden
 
@@ -340,7 +342,7 @@ Partial Public Class Form1
             ' source file itself, so the overwrite prompt always appears, and Yes replaces the
             ' original.
             destination1 = destfolder & "\" & destnamewithoutext & Path.GetExtension(item)
-            sortiecut1 = destfolder & "\" & "temp\" & selectfile
+            sortiecut1 = destfolder & "\" & tempname & "\" & selectfile
 
             inoutfunction()
 
@@ -507,16 +509,17 @@ Partial Public Class Form1
             End If
             selectfile = Path.GetFileName(item)
             di = New DirectoryInfo(destfolder)
-            di.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destfolder)
+            di.CreateSubdirectory(tempname)
 
-            tmpfolderpath = destfolder & "\" & "temp\"
+            tmpfolderpath = destfolder & "\" & tempname & "\"
             dirInfo = New DirectoryInfo(tmpfolderpath)
             dirInfo.Attributes = FileAttributes.Hidden
 
             destname1 = tmpfolderpath & selectfile & ".wav"
             destnamewithoutext = Path.GetFileNameWithoutExtension(selectfile)
             destination1 = destfolder & "\" & destnamewithoutext & ".wav"
-            sortiecut1 = destfolder & "\" & "temp\" & selectfile
+            sortiecut1 = destfolder & "\" & tempname & "\" & selectfile
 
             inoutfunction()
 

@@ -232,14 +232,15 @@ Partial Public Class Form1
             Dim ffilename As String = Path.GetFileName(item)
 
             Dim infodirectory As New DirectoryInfo(destination)
-            infodirectory.CreateSubdirectory("temp")
-            Dim ftemp As String = destination & "\temp\"
+            Dim tempname As String = TempFolderName(destination)
+            infodirectory.CreateSubdirectory(tempname)
+            Dim ftemp As String = destination & "\" & tempname & "\"
             Dim directory As New DirectoryInfo(ftemp)
             directory.Attributes = FileAttributes.Hidden
             Dim finaltemp As String = ftemp & ffilename & ".mov"
             Dim fnamewithoutextension As String = Path.GetFileNameWithoutExtension(ffilename)
             Dim finaldestination As String = destination & "\" & fnamewithoutextension & "_ProRes_422_HQ" & ".mov"
-            Dim finaldestination2 As String = destination & "\temp\" & ffilename
+            Dim finaldestination2 As String = destination & "\" & tempname & "\" & ffilename
 
             Dim fullTC As String
             If Form2.btimecode1 <> Nothing And Form2.btimecode2 <> Nothing And Form2.btimecode3 <> Nothing And Form2.btimecode4 <> Nothing Then
@@ -374,14 +375,15 @@ Partial Public Class Form1
             Dim ffilename As String = Path.GetFileName(item)
 
             Dim infodirectory As New DirectoryInfo(destination)
-            infodirectory.CreateSubdirectory("temp")
-            Dim ftemp As String = destination & "\temp\"
+            Dim tempname As String = TempFolderName(destination)
+            infodirectory.CreateSubdirectory(tempname)
+            Dim ftemp As String = destination & "\" & tempname & "\"
             Dim directory As New DirectoryInfo(ftemp)
             directory.Attributes = FileAttributes.Hidden
             Dim finaltemp As String = ftemp & ffilename & ".mov"
             Dim fnamewithoutextension As String = Path.GetFileNameWithoutExtension(ffilename)
             Dim finaldestination As String = destination & "\" & fnamewithoutextension & "_ProRes_422" & ".mov"
-            Dim finaldestination2 As String = destination & "\temp\" & ffilename
+            Dim finaldestination2 As String = destination & "\" & tempname & "\" & ffilename
 
             Dim fullTC As String
             If Form2.btimecode1 <> Nothing And Form2.btimecode2 <> Nothing And Form2.btimecode3 <> Nothing And Form2.btimecode4 <> Nothing Then

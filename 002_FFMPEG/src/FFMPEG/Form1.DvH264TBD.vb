@@ -38,10 +38,11 @@ Partial Public Class Form1
             End If
             Dim outputfile_noext_srcfile As String = Path.GetFileName(source_file)
             Dim directory As New DirectoryInfo(outputfolder)
-            ' CreateSubdirectory does nothing if temp already exists. It is hidden so intermediate
+            ' The work folder takes a name that no folder there has yet. It is hidden so intermediate
             ' files stay out of view in the output folder.
-            directory.CreateSubdirectory("temp")
-            Dim tempPath As String = outputfolder & "\temp\"
+            Dim tempname As String = TempFolderName(outputfolder)
+            directory.CreateSubdirectory(tempname)
+            Dim tempPath As String = outputfolder & "\" & tempname & "\"
             Dim info As DirectoryInfo = New DirectoryInfo(tempPath)
             info.Attributes = FileAttributes.Hidden
             ' This must equal finalname & ".mov", which is the path ffmpeg writes to. The move
@@ -49,7 +50,7 @@ Partial Public Class Form1
             ' D:\clips\temp\a.avi.mov and ends up as D:\clips\a_DV_TC.mov or D:\clips\a_DV.mov.
             Dim outputfile As String = tempPath & outputfile_noext_srcfile & ".mov"
             Dim nomdefichierfinalAVI = Path.GetFileNameWithoutExtension(outputfile_noext_srcfile)
-            Dim finalname As String = outputfolder & "\temp\" & outputfile_noext_srcfile
+            Dim finalname As String = outputfolder & "\" & tempname & "\" & outputfile_noext_srcfile
             Dim timecode_really1 As String = Form2.timecode1
             Dim timecode_really2 As String = Form2.timecode2
             Dim timecode_really3 As String = Form2.timecode3
@@ -242,8 +243,9 @@ Partial Public Class Form1
             End If
             Dim outputfile_noext_srcfile As String = Path.GetFileName(source_file)
             Dim directory As New DirectoryInfo(outputfolder)
-            directory.CreateSubdirectory("temp")
-            Dim tempPath As String = outputfolder & "\temp\"
+            Dim tempname As String = TempFolderName(outputfolder)
+            directory.CreateSubdirectory(tempname)
+            Dim tempPath As String = outputfolder & "\" & tempname & "\"
             Dim info As DirectoryInfo = New DirectoryInfo(tempPath)
             info.Attributes = FileAttributes.Hidden
             ' ComboBox2.Text is the container extension here, including its dot, whereas the DV
@@ -252,7 +254,7 @@ Partial Public Class Form1
             Dim outputfile As String = tempPath & outputfile_noext_srcfile & ComboBox2.Text
             Dim nomdefichierfinalAVI = Path.GetFileNameWithoutExtension(outputfile_noext_srcfile)
             Dim destinationfile As String = outputfolder & "\" & nomdefichierfinalAVI & "_H.264" & ComboBox2.Text
-            Dim finalname As String = outputfolder & "\temp\" & outputfile_noext_srcfile
+            Dim finalname As String = outputfolder & "\" & tempname & "\" & outputfile_noext_srcfile
             ' This forces 4:2:0 chroma on the H.264 output; the trailing space separates it from
             ' the output path.
             Dim cinqcinq As String = "-pix_fmt yuv420p "

@@ -93,17 +93,17 @@ Partial Public Class Form1
             Dim fileExt = Path.GetFileName(fich)
             Dim fileName = Path.GetFileNameWithoutExtension(fich)
             Dim subDir = New DirectoryInfo(dirName)
-            ' CreateSubdirectory does not fail if temp already exists, so a leftover folder from
-            ' an earlier run is reused.
-            subDir.CreateSubdirectory("temp")
-            Dim dirTemp As String = dirName & "\temp\"
+            ' The work folder takes a name that no folder there has yet.
+            Dim tempname As String = TempFolderName(dirName)
+            subDir.CreateSubdirectory(tempname)
+            Dim dirTemp As String = dirName & "\" & tempname & "\"
             Dim dossierTemp2 = New DirectoryInfo(dirTemp)
             dossierTemp2.Attributes = FileAttributes.Hidden
             ' The source extension is kept in the output name: D:\in\clip.mov gives
             ' D:\in\temp\clip.mov.mpg, the same path the encoder writes as dirName2 & ".mpg".
             Dim nouvExt As String = dirTemp & fileExt & ".mpg"
             Dim nouvOut As String = Path.GetFileNameWithoutExtension(fileExt)
-            Dim dirName2 = dirName & "\temp\" & fileExt
+            Dim dirName2 = dirName & "\" & tempname & "\" & fileExt
             Dim timecode01 = Form2.timecode1
             Dim timecode02 = Form2.timecode2
             Dim timecode03 = Form2.timecode3

@@ -54,10 +54,11 @@ Partial Public Class Form1
             End If
             srcfile = System.IO.Path.GetFileName(item)
             resultdirectory = New System.IO.DirectoryInfo(srcdirectory)
-            ' CreateSubdirectory does not fail when "temp" already exists. Assigning Hidden
+            ' The work folder takes a name that no folder there has yet. Assigning Hidden
             ' replaces the folder's other attributes.
-            resultdirectory.CreateSubdirectory("temp")
-            compdirectory1 = srcdirectory + "\temp\"
+            Dim tempname As String = TempFolderName(srcdirectory)
+            resultdirectory.CreateSubdirectory(tempname)
+            compdirectory1 = srcdirectory + "\" + tempname + "\"
 
             Dim objParent3 As New System.IO.DirectoryInfo(compdirectory1)
             objParent3.Attributes = IO.FileAttributes.Hidden
@@ -70,7 +71,7 @@ Partial Public Class Form1
             Dim sname = System.IO.Path.GetFileNameWithoutExtension(srcfile)
             ' pass1 is both the -passlogfile prefix and the base of the temporary output, so pass
             ' logs and output share the hidden temp folder and are removed with it.
-            pass1 = srcdirectory + "\temp\" + srcfile
+            pass1 = srcdirectory + "\" + tempname + "\" + srcfile
             ' inpoint and outpoint are read only after this call.
             Call inoutfunction()
 

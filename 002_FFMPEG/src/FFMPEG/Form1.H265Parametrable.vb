@@ -77,11 +77,11 @@ Partial Public Class Form1
             End If
             shorterfile = Path.GetFileName(file)
             Dim createsubdirectory As New DirectoryInfo(dest)
-            ' The encoder writes into dest\temp, and the file is only moved to its final name
-            ' after a successful run. CreateSubdirectory returns the existing folder if "temp" is
-            ' already there.
-            createsubdirectory.CreateSubdirectory("temp")
-            Dim folder As String = dest & "\temp\"
+            ' The encoder writes into a work folder in dest whose name no folder there has yet,
+            ' and the file is only moved to its final name after a successful run.
+            Dim tempname As String = TempFolderName(dest)
+            createsubdirectory.CreateSubdirectory(tempname)
+            Dim folder As String = dest & "\" & tempname & "\"
             Dim tempfolder As New DirectoryInfo(folder)
             tempfolder.Attributes = FileAttributes.Hidden
 
@@ -91,7 +91,7 @@ Partial Public Class Form1
             fullname2 = folder & shorterfile & ComboBox2.Text
             ' This is the base of the final name, e.g. clip.mov becomes clip_H.265.mp4.
             fullname4 = Path.GetFileNameWithoutExtension(shorterfile)
-            fullname3 = dest & "\temp\" & shorterfile
+            fullname3 = dest & "\" & tempname & "\" & shorterfile
             inoutfunction()
 
             ' Any non-empty rate setting forces 25 fps; its actual value is not used.

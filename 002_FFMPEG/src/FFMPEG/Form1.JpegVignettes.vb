@@ -43,9 +43,10 @@ Partial Public Class Form1
             Dim filename2 As String = Path.GetFileName(line)
 
             Dim stemp As New DirectoryInfo(destination)
-            stemp.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destination)
+            stemp.CreateSubdirectory(tempname)
 
-            Dim pathfichiertemp As String = destination + "\temp\"
+            Dim pathfichiertemp As String = destination + "\" + tempname + "\"
 
             Dim tempfolder As DirectoryInfo = New DirectoryInfo(pathfichiertemp)
 
@@ -58,7 +59,7 @@ Partial Public Class Form1
 
             Dim filename As String = System.IO.Path.GetFileNameWithoutExtension(filename2)
 
-            Dim outputfile As String = destination + "\temp\" + filename2
+            Dim outputfile As String = destination + "\" + tempname + "\" + filename2
 
 
             inoutfunction()
@@ -300,9 +301,10 @@ Partial Public Class Form1
             Dim filename2 As String = Path.GetFileName(line)
 
             Dim stemp As New DirectoryInfo(destination)
-            stemp.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destination)
+            stemp.CreateSubdirectory(tempname)
 
-            Dim pathfichiertemp As String = destination + "\temp\"
+            Dim pathfichiertemp As String = destination + "\" + tempname + "\"
 
             Dim tempfolder As DirectoryInfo = New DirectoryInfo(pathfichiertemp)
 
@@ -314,7 +316,7 @@ Partial Public Class Form1
 
             Dim destfile As String = destination + "\" + filename + ".jpg"
 
-            Dim outputfile As String = destination + "\temp\" + filename2
+            Dim outputfile As String = destination + "\" + tempname + "\" + filename2
             Dim entre As String
             ' No drawtext chain exists here, so the deinterlacer is always a standalone filter
             ' option.

@@ -31,8 +31,9 @@ Partial Public Class Form1
             ' The encoder writes into a hidden "temp" folder beside the output, and the file is
             ' moved to its final name only after start() returns. Example: "D:\clips\a.wav" is
             ' encoded to "D:\clips\temp\a.wav.mp3" and then moved to "D:\clips\a.mp3".
-            foldercreat.CreateSubdirectory("temp")
-            dir3 = (pathdestination & "\temp\")
+            Dim tempname As String = TempFolderName(pathdestination)
+            foldercreat.CreateSubdirectory(tempname)
+            dir3 = (pathdestination & "\" & tempname & "\")
             ddeleted = New DirectoryInfo(dir3)
             ddeleted.Attributes = IO.FileAttributes.Hidden
             ' msdir must match destination & ".mp3" from the arguments, because the encoder writes
@@ -40,7 +41,7 @@ Partial Public Class Form1
             msdir = (dir3 & namefrom & ".mp3")
             fichier = Path.GetFileNameWithoutExtension(namefrom)
             Dim destchemin As String = (pathdestination & "\" & fichier & ".mp3")
-            destination = (pathdestination & "\temp\" & namefrom)
+            destination = (pathdestination & "\" & tempname & "\" & namefrom)
             ' Called before the arguments are built, because they read inpoint and outpoint.
             inoutfunction()
             Dim encodecheck As Integer = 1
@@ -196,14 +197,15 @@ Partial Public Class Form1
             End If
             namefrom = Path.GetFileName(item)
             foldercreat = New DirectoryInfo(pathdestination)
-            foldercreat.CreateSubdirectory("temp")
-            dir3 = pathdestination & "\temp\"
+            Dim tempname As String = TempFolderName(pathdestination)
+            foldercreat.CreateSubdirectory(tempname)
+            dir3 = pathdestination & "\" & tempname & "\"
             ddeleted = New DirectoryInfo(dir3)
             ddeleted.Attributes = IO.FileAttributes.Hidden
             msdir = dir3 & namefrom & ".mov"
             fichier = Path.GetFileNameWithoutExtension(namefrom)
             Dim destchemin As String = pathdestination & "\" & fichier & "_DNxHD_36.mov"
-            destination = pathdestination & "\temp\" & namefrom
+            destination = pathdestination & "\" & tempname & "\" & namefrom
             ' A timecode is added only when all four parts are set. Example: 10, 00, 00, 00 gives
             ' "-timecode 10:00:00:00 ".
             If Form2.btimecode1 <> vbNullString And Form2.btimecode2 <> vbNullString And Form2.btimecode3 <> vbNullString And Form2.btimecode4 <> vbNullString Then
@@ -352,14 +354,15 @@ Partial Public Class Form1
             End If
             namefrom = Path.GetFileName(item)
             foldercreat = New DirectoryInfo(pathdestination)
-            foldercreat.CreateSubdirectory("temp")
-            dir3 = pathdestination & "\temp\"
+            Dim tempname As String = TempFolderName(pathdestination)
+            foldercreat.CreateSubdirectory(tempname)
+            dir3 = pathdestination & "\" & tempname & "\"
             ddeleted = New DirectoryInfo(dir3)
             ddeleted.Attributes = IO.FileAttributes.Hidden
             msdir = dir3 & namefrom & ".mov"
             fichier = Path.GetFileNameWithoutExtension(namefrom)
             Dim destchemin As String = pathdestination & "\" & fichier & "_DNxHD_120.mov"
-            destination = pathdestination & "\temp\" & namefrom
+            destination = pathdestination & "\" & tempname & "\" & namefrom
             If Form2.btimecode1 <> vbNullString And Form2.btimecode2 <> vbNullString And Form2.btimecode3 <> vbNullString And Form2.btimecode4 <> vbNullString Then
                 timecode = "-timecode " & Form2.btimecode1 & ":" & Form2.btimecode2 & ":" & Form2.btimecode3 & ":" & Form2.btimecode4 & " "
             Else

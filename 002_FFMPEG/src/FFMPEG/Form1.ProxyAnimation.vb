@@ -33,12 +33,13 @@ Partial Public Class Form1
             Dim filename As String = Path.GetFileName(filepath)
 
             Dim di As New IO.DirectoryInfo(destinationpath)
-            di.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destinationpath)
+            di.CreateSubdirectory(tempname)
 
             ' Encoding goes into a hidden temp folder and is moved out only when finished. For
             ' example, "D:\out" and "clip.avi" encode to "D:\out\temp\clip.avi.mov", which is then
             ' moved to "D:\out\clip_ProRes_Proxy.mov".
-            Dim tempfolder As String = destinationpath & "\temp\"
+            Dim tempfolder As String = destinationpath & "\" & tempname & "\"
 
             Dim dff As New IO.DirectoryInfo(tempfolder)
             dff.Attributes = IO.FileAttributes.Hidden
@@ -46,7 +47,7 @@ Partial Public Class Form1
             Dim destinationfilepath As String = tempfolder & filename & ".mov"
             Dim filenameclean As String = Path.GetFileNameWithoutExtension(filename)
             Dim filenamecleanpath As String = destinationpath & "\" & filenameclean & "_ProRes_Proxy.mov"
-            Dim destinationfilepathbis As String = destinationpath & "\temp\" & filename
+            Dim destinationfilepathbis As String = destinationpath & "\" & tempname & "\" & filename
             Dim timecodeadd As String
 
             ' The timecode is added only when all four parts are set, e.g. 10, 00, 00, 00 gives
@@ -223,9 +224,10 @@ Partial Public Class Form1
             Dim filename As String = Path.GetFileName(filepath)
 
             Dim di As New IO.DirectoryInfo(destinationpath)
-            di.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(destinationpath)
+            di.CreateSubdirectory(tempname)
 
-            Dim tempfolder As String = destinationpath & "\temp\"
+            Dim tempfolder As String = destinationpath & "\" & tempname & "\"
 
             Dim dff As New IO.DirectoryInfo(tempfolder)
             dff.Attributes = IO.FileAttributes.Hidden
@@ -233,7 +235,7 @@ Partial Public Class Form1
             Dim destinationfilepath As String = tempfolder & filename & ".mov"
             Dim filenameclean As String = Path.GetFileNameWithoutExtension(filename)
             Dim filenamecleanpath As String = destinationpath & "\" & filenameclean & "_QT_Animation.mov"
-            Dim destinationfilepathbis As String = destinationpath & "\temp\" & filename
+            Dim destinationfilepathbis As String = destinationpath & "\" & tempname & "\" & filename
             Dim timecodeadd As String
 
             If Form2.btimecode1 <> Nothing And Form2.btimecode2 <> Nothing And Form2.btimecode3 <> Nothing And Form2.btimecode4 <> Nothing Then

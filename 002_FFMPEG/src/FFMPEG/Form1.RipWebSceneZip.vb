@@ -141,9 +141,10 @@ Partial Public Class Form1
 
             Dim finalfolder As String = dest.Text
             Dim mydirectory As New IO.DirectoryInfo(finalfolder)
-            mydirectory.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(finalfolder)
+            mydirectory.CreateSubdirectory(tempname)
 
-            Dim output As String = finalfolder & "\temp\"
+            Dim output As String = finalfolder & "\" & tempname & "\"
             Dim di As New IO.DirectoryInfo(output)
             ' This replaces all existing attributes of temp with Hidden alone.
             di.Attributes = IO.FileAttributes.Hidden
@@ -318,15 +319,16 @@ Partial Public Class Form1
 
             Dim webnamesrt As String = webname.Replace(Chr(34), "")
             Dim mydirectory As New IO.DirectoryInfo(finalfolder)
-            mydirectory.CreateSubdirectory("temp")
+            Dim tempname As String = TempFolderName(finalfolder)
+            mydirectory.CreateSubdirectory(tempname)
 
-            Dim output As String = finalfolder & "\temp\"
+            Dim output As String = finalfolder & "\" & tempname & "\"
             Dim di As New IO.DirectoryInfo(output)
             di.Attributes = IO.FileAttributes.Hidden
 
             ' The download lands in temp and reaches the destination only after it succeeds or is
             ' converted.
-            Dim inputytb As String = finalfolder & "\temp\" & webnamesrt
+            Dim inputytb As String = finalfolder & "\" & tempname & "\" & webnamesrt
 
             If File.Exists(webnameext) Then
                 Dim result As System.Windows.Forms.DialogResult
@@ -359,7 +361,7 @@ Partial Public Class Form1
 
             Dim webnameshort As String = GetFileNameWithoutExtension(webnamesrt)
 
-            Dim finaloutput As String = finalfolder & "\temp\" & webnamesrt
+            Dim finaloutput As String = finalfolder & "\" & tempname & "\" & webnamesrt
 
             ' mp3 is checked first, so if both flags are set only the mp3 conversion runs.
             If Form6.mp3 = 1 Then
@@ -459,9 +461,10 @@ Partial Public Class Form1
         folder = GetDirectoryName(videopath)
 
         Dim mydirectory As New IO.DirectoryInfo(folder)
-        mydirectory.CreateSubdirectory("temp")
+        Dim tempname As String = TempFolderName(folder)
+        mydirectory.CreateSubdirectory(tempname)
 
-        Dim cache As String = folder & "\temp"
+        Dim cache As String = folder & "\" & tempname
         thumbnails = cache
 
         Dim di As New IO.DirectoryInfo(cache)
@@ -543,9 +546,10 @@ Partial Public Class Form1
 
                 Dim sDirectory As String = destination
                 Dim mydirectory As New IO.DirectoryInfo(sDirectory)
-                mydirectory.CreateSubdirectory("temp")
+                Dim tempname As String = TempFolderName(destination)
+                mydirectory.CreateSubdirectory(tempname)
 
-                Dim cache As String = destination & "temp"
+                Dim cache As String = destination & tempname
                 Dim di As New IO.DirectoryInfo(cache)
                 di.Attributes = IO.FileAttributes.Hidden
                 ' -j stores entries without their folders, and -b puts zip's work files in the

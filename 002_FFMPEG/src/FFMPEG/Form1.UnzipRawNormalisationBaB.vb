@@ -269,10 +269,11 @@ Partial Public Class Form1
             Dim returt As DialogResult
             'Creating temp folder to prevent errors
             Dim tempdirectory As New DirectoryInfo(destination)
-            ' CreateSubdirectory does nothing if temp already exists. Every exit path below
+            ' The work folder takes a name that no folder there has yet. Every exit path below
             ' deletes the folder again.
-            tempdirectory.CreateSubdirectory("temp")
-            Dim temppath As String = destination & "\temp\"
+            Dim tempname As String = TempFolderName(destination)
+            tempdirectory.CreateSubdirectory(tempname)
+            Dim temppath As String = destination & "\" & tempname & "\"
             Dim folder As New DirectoryInfo(temppath)
             folder.Attributes = FileAttributes.Hidden
             Dim withoutextension As String = Path.GetFileNameWithoutExtension(fullname)
@@ -296,7 +297,7 @@ Partial Public Class Form1
             End If
             If exportaudio = 1 Then
                 'Conversion du fichier en WAV pour analyse avec EBU FMPEG
-                Dim translation As String = destination & "\temp\Loudness"
+                Dim translation As String = destination & "\" & tempname & "\Loudness"
                 ' The audio is first decoded to a WAV in temp for the loudness analysis. -vn drops
                 ' any video track.
                 argentranslation = " -threads 8 -i " & Chr(34) & item & Chr(34) & " -vn " & Chr(34) & translation & ".wav" & Chr(34)
@@ -438,8 +439,9 @@ Partial Public Class Form1
         extension = Path.GetExtension(fullnamewithext)
         'Creating temp folder to prevent errors
         Dim tempdirectory As New DirectoryInfo(destination)
-        tempdirectory.CreateSubdirectory("temp")
-        Dim temppath As String = destination & "\temp\"
+        Dim tempname As String = TempFolderName(destination)
+        tempdirectory.CreateSubdirectory(tempname)
+        Dim temppath As String = destination & "\" & tempname & "\"
         Dim folder As New DirectoryInfo(temppath)
         folder.Attributes = FileAttributes.Hidden
         Dim dlg As New SaveFileDialog
@@ -452,7 +454,7 @@ Partial Public Class Form1
             ' The chosen name gets the first item's extension appended, so "C:\out\clip" becomes
             ' "C:\out\clip.mov" for .mov inputs.
             outputfile = dlg.FileName & extension
-            boutabout = destination & "\temp\" & Path.GetFileNameWithoutExtension(dlg.FileName) & extension
+            boutabout = destination & "\" & tempname & "\" & Path.GetFileNameWithoutExtension(dlg.FileName) & extension
         Else
             My.Computer.FileSystem.DeleteDirectory(temppath, FileIO.DeleteDirectoryOption.DeleteAllContents)
             cancelled = True

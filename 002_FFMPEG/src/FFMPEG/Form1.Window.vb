@@ -410,7 +410,7 @@ suite:
 
 
         Try
-            My.Computer.FileSystem.DeleteDirectory(dest.Text & "\temp", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            My.Computer.FileSystem.DeleteDirectory(worktemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Catch
         End Try
         Try
