@@ -118,6 +118,7 @@ Partial Public Class Form1
                 ' inoutfunction has run for this item.
                 startoption = " -threads 8" & inpoint & " -" & "i """ & itm & """" & Form3.start & outpoint & encode & tcode & ComboBox1.Text.Replace("ffmpeg", "") & " """ & encode2 & ComboBox2.Text & """"
 
+                Dim encoded As Boolean = False
                 Try
                     Me.boxencode.Text = "Fichier en cours : " & selectfile
                     objProcess.StartInfo.Arguments = startoption
@@ -210,6 +211,8 @@ Partial Public Class Form1
                             ' fencode.Text holds a number; "-=" converts it implicitly and writes
                             ' the new value back as text.
                             fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
                     End If
                 Catch
@@ -222,7 +225,7 @@ Partial Public Class Form1
 
                 ' The finished file is uploaded only when an FTP target is set and the batch was
                 ' not cancelled.
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = destination
                     destinationpath = destfolder
                     upload()
@@ -373,6 +376,7 @@ Partial Public Class Form1
 
 
 
+                Dim encoded As Boolean = False
                 Try
 
                     Me.boxencode.Text = "En cours d'encodage : " & selectfile
@@ -437,6 +441,8 @@ Partial Public Class Form1
                             My.Computer.FileSystem.DeleteFile(destination1)
                             FailedFiles1.Add(item)
                             fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
 
                     End If
@@ -449,7 +455,7 @@ Partial Public Class Form1
 
                 End Try
 
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = destination1
                     destinationpath = destfolder
                     upload()
@@ -547,6 +553,7 @@ Partial Public Class Form1
                 ' D:\clips\temp\a.mov.wav, then moved to D:\clips\a.wav.
                 startoption = " -threads 8" & inpoint & " -" & "i """ & item & """" & Form3.start & outpoint & " -vn " & """" & sortiecut1 & ".wav" & """"
 
+                Dim encoded As Boolean = False
                 Try
 
                     Me.boxencode.Text = "En cours d'encodage : " & selectfile
@@ -617,6 +624,8 @@ Partial Public Class Form1
                             My.Computer.FileSystem.DeleteFile(destination1)
                             FailedFiles1.Add(item)
                             fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
 
                     End If
@@ -629,7 +638,7 @@ Partial Public Class Form1
 
                 End Try
 
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = destination1
                     destinationpath = destfolder
                     upload()

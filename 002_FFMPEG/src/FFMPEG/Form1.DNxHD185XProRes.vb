@@ -112,6 +112,7 @@ Partial Public Class Form1
                 ' begin with a space. The quoted output path, finaldestination2 plus ".mov", is
                 ' the same path as finaltemp.
                 Dim args As String = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & frameratevalue & dnxhdwidthstring & fullTC & "-acodec pcm_s16le -vcodec dnxhd -b:v 185M " & entrelacestring & " -pix_fmt yuv422p10 " & Chr(34) & finaldestination2 & ".mov" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & ffilename
                     objProcess.StartInfo.Arguments = args
@@ -178,13 +179,15 @@ Partial Public Class Form1
                         ' fencode.Text holds a number as text. -= converts it to a number and
                         ' back, so "5" becomes "4".
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(ftemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     problemlist.Add(item)
                     fencode.Text -= 1
                 End Try
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = finaldestination
                     destinationpath = destination
                     upload()
@@ -277,6 +280,7 @@ Partial Public Class Form1
                 ' ProRes 422 HQ is FFmpeg profile 3, with 24-bit PCM audio. Unlike the DNxHD
                 ' worker, no size or interlace options are added.
                 Dim args As String = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & frameratevalue & fullTC & " -vcodec prores -profile:v 3 -acodec pcm_s24le " & Chr(34) & finaldestination2 & ".mov" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & ffilename
                     objProcess.StartInfo.Arguments = args
@@ -326,13 +330,15 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(finaldestination)
                         problemlist.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(ftemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     problemlist.Add(item)
                     fencode.Text -= 1
                 End Try
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = finaldestination
                     destinationpath = destination
                     upload()
@@ -418,6 +424,7 @@ Partial Public Class Form1
             If condition = 1 Then
                 ' Profile 2 is standard ProRes 422. Otherwise the arguments match the HQ worker.
                 Dim args As String = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & frameratevalue & fullTC & " -vcodec prores -profile:v 2 -acodec pcm_s24le " & Chr(34) & finaldestination2 & ".mov" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & ffilename
                     objProcess.StartInfo.Arguments = args
@@ -467,13 +474,15 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(finaldestination)
                         problemlist.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(ftemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     problemlist.Add(item)
                     fencode.Text -= 1
                 End Try
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = finaldestination
                     destinationpath = destination
                     upload()

@@ -125,6 +125,7 @@ Partial Public Class Form1
                 params = " -threads 8" & inpoint & " -i """ & source_file & """" & Form3.start & outpoint & " -aspect " & ComboBox2.Text.Replace("/", ":") & " -acodec pcm_s16le -ar 48000 -ac 2 -s 720x576 -vcodec dvvideo -b:v 25000 -r 25 """ & finalname & ".mov"""
             End If
             If encode_dv = 1 Then
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & outputfile_noext_srcfile
                     objProcess.StartInfo.Arguments = params
@@ -189,6 +190,8 @@ Partial Public Class Form1
                         ' Any exception in the encode block clears the temp folder and records the
                         ' clip, and the batch then continues with the next clip.
                         fencode.Text = fencode.Text - 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(tempPath, DeleteDirectoryOption.DeleteAllContents)
@@ -198,7 +201,7 @@ Partial Public Class Form1
 
                 ' The loop below only ends once uploadfile is set back to Nothing. Every outcome
                 ' of upload has to clear it, or this worker waits forever.
-                If Not Form7.FTP = Nothing And Not cancelled Then
+                If Not Form7.FTP = Nothing And Not cancelled And encoded Then
                     uploadfile = destinationfile2
                     destinationpath = outputfolder
                     upload()
@@ -284,6 +287,7 @@ Partial Public Class Form1
             End If
             If encode_420 = 1 Then
                 Dim params As String = " -threads 8 -i """ & source_file & """" & deinter & " -b:a 192k -acodec libvo_aacenc -ar 48000 -vcodec libx264 -vprofile high -level 51 -b:v 1400k " & cinqcinq & """" & finalname & ComboBox2.Text & """"
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & outputfile_noext_srcfile
                     objProcess.StartInfo.Arguments = params
@@ -332,6 +336,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(destinationfile)
                         error_files.Add(source_file)
                         fencode.Text = fencode.Text - 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(tempPath, DeleteDirectoryOption.DeleteAllContents)
@@ -342,7 +348,7 @@ Partial Public Class Form1
 
                 ' The upload follows the same wait rule as the DV worker; uploadfile must return
                 ' to Nothing.
-                If Not Form7.FTP = Nothing And Not cancelled Then
+                If Not Form7.FTP = Nothing And Not cancelled And encoded Then
                     uploadfile = destinationfile
                     destinationpath = outputfolder
                     upload()

@@ -292,6 +292,7 @@ Partial Public Class Form1
             End If
 
             If destinationsw = 1 Then
+                Dim encoded As Boolean = False
                 Try
 
                     boxencode.Text = "Fichier en cours : " + srcfile
@@ -378,6 +379,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(compdirectory)
                         errorlist.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch ex As Exception
@@ -388,7 +391,7 @@ Partial Public Class Form1
 
                 ' Upload is skipped once cancelled is set, and it runs even after a failed encode
                 ' of this item.
-                If Form7.FTP <> Nothing And Not cancelled Then
+                If Form7.FTP <> Nothing And Not cancelled And encoded Then
                     uploadfile = compdirectory
                     destinationpath = srcdirectory
                     upload()

@@ -311,6 +311,7 @@ Partial Public Class Form1
             End If
 
             If tester = 1 Then
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & shorterfile
 
@@ -394,6 +395,8 @@ Partial Public Class Form1
                         sb.Add(file)
                         fencode.Text = fencode.Text - 1
 
+                    Else
+                        encoded = True
                     End If
 
 
@@ -407,7 +410,7 @@ Partial Public Class Form1
                 End Try
                 ' Uploads run one at a time. The loop polls every 100 ms, with no time limit,
                 ' until uploadfile becomes Nothing.
-                If Form7.FTP <> Nothing And cancelled = False Then
+                If Form7.FTP <> Nothing And cancelled = False And encoded Then
                     uploadfile = finalname
                     destinationpath = dest
 

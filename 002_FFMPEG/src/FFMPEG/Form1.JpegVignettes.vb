@@ -349,6 +349,7 @@ Partial Public Class Form1
                 ' -r 1 keeps one frame per second, -q:v 1 asks for the highest JPEG quality and
                 ' -an drops audio.
                 Dim argumentsjpg As String = " -threads 8" + inpoint + " -i " + "" + Chr(34) + line + Chr(34) + Form3.start + entre + " -q:v 1 -r 1 -an " + (aspect) + Chr(34) + outputfile + ".jpg" + Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " + filename2
                     objProcess.StartInfo.Arguments = argumentsjpg
@@ -393,6 +394,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(destfile)
                         lines.Add(line)
                         fencode.Text = fencode.Text - 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch ex As Exception
@@ -402,7 +405,7 @@ Partial Public Class Form1
                 End Try
 
 
-                If Not Form7.FTP = Nothing And cancelled = False Then
+                If Not Form7.FTP = Nothing And cancelled = False And encoded Then
 
                     uploadfile = destfile
                     destinationpath = destination

@@ -67,6 +67,7 @@ Partial Public Class Form1
                 ' output. inpoint therefore has to stay before "-i", and outpoint after it. Each
                 ' fragment brings its own leading space.
                 arguments = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & " -vn -acodec mp3 -b:a 320k " & Chr(34) & destination & ".mp3" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "En cours d'encodage : " & namefrom
                     objProcess.StartInfo.Arguments = arguments
@@ -132,6 +133,8 @@ Partial Public Class Form1
                             ' fencode holds a count as text. VB converts it, subtracts one and
                             ' writes it back, so the label must stay numeric.
                             Me.fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
                     End If
                 Catch
@@ -143,7 +146,7 @@ Partial Public Class Form1
                 End Try
                 ' Uploads run one at a time. The loop polls every 100 ms until uploadfile is
                 ' cleared, so the next encode starts only after this upload ends.
-                If Form7.FTP <> vbNullString And cancelled = False Then
+                If Form7.FTP <> vbNullString And cancelled = False And encoded Then
                     uploadfile = destchemin
                     destinationpath = pathdestination
                     upload()
@@ -255,6 +258,7 @@ Partial Public Class Form1
                 ' space or are empty. Example: " -r 25 " & "-s 1920x1080 " & "-timecode
                 ' 10:00:00:00 " & "-acodec ..." keeps every option separate.
                 arguments = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & vitesse & drop & taille & timecode & "-acodec pcm_s16le -vcodec dnxhd -b:v 36M " & Chr(34) & destination & ".mov" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & namefrom
                     objProcess.StartInfo.Arguments = arguments
@@ -298,6 +302,8 @@ Partial Public Class Form1
                             My.Computer.FileSystem.DeleteFile(destchemin)
                             listbox1_itemerr.Add(item)
                             Me.fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
                     End If
                 Catch
@@ -305,7 +311,7 @@ Partial Public Class Form1
                     listbox1_itemerr.Add(item)
                     Me.fencode.Text -= 1
                 End Try
-                If Form7.FTP <> vbNullString And cancelled = False Then
+                If Form7.FTP <> vbNullString And cancelled = False And encoded Then
                     uploadfile = destchemin
                     destinationpath = pathdestination
                     upload()
@@ -406,6 +412,7 @@ Partial Public Class Form1
                 ' is why its else-branch is " " rather than empty; otherwise the output path would
                 ' join onto "120M".
                 arguments = " -threads 8" & inpoint & " -i " & Chr(34) & item & Chr(34) & Form3.start & outpoint & vitesse & taille & timecode & "-acodec pcm_s16le -vcodec dnxhd -b:v 120M" & drop & Chr(34) & destination & ".mov" & Chr(34)
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & namefrom
                     objProcess.StartInfo.Arguments = arguments
@@ -449,6 +456,8 @@ Partial Public Class Form1
                             My.Computer.FileSystem.DeleteFile(destchemin)
                             listbox1_itemerr.Add(item)
                             Me.fencode.Text -= 1
+                        Else
+                            encoded = True
                         End If
                     End If
                 Catch
@@ -456,7 +465,7 @@ Partial Public Class Form1
                     listbox1_itemerr.Add(item)
                     Me.fencode.Text -= 1
                 End Try
-                If Form7.FTP <> vbNullString And cancelled = False Then
+                If Form7.FTP <> vbNullString And cancelled = False And encoded Then
                     uploadfile = destchemin
                     destinationpath = pathdestination
                     upload()

@@ -88,6 +88,7 @@ Partial Public Class Form1
                 ' applies to the input, while outpoint comes after it. Profile 0 is the ProRes
                 ' proxy profile, and the audio is 24-bit PCM.
                 Dim dim2 As String = " -threads 8" & inpoint & " -i """ & filepath & """" & Form3.start & outpoint & raterccd & timecodeadd & " -vcodec prores -profile:v 0 -acodec pcm_s24le """ & destinationfilepathbis & ".mov"""
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & filename
                     objProcess.StartInfo.Arguments = dim2
@@ -151,13 +152,15 @@ Partial Public Class Form1
                         ' This relies on VB converting the label text to a number and back, e.g.
                         ' "5" becomes "4". A non-numeric text would throw.
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
                 Catch : My.Computer.FileSystem.DeleteDirectory(tempfolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     errfilepath.Add(filepath)
                     fencode.Text -= 1
                 End Try
 
-                If Not Form7.FTP = Nothing And cancelled = False Then
+                If Not Form7.FTP = Nothing And cancelled = False And encoded Then
                     uploadfile = filenamecleanpath
                     ' The field copy is needed because the local destinationpath shadows it.
                     ' upload() reads the field.
@@ -278,6 +281,7 @@ Partial Public Class Form1
             End If
             If vartest = 1 Then
                 Dim dim2 As String = " -threads 8" & inpoint & " -i """ & filepath & """" & Form3.start & outpoint & raterccd & filterad & timecodeadd & "-vcodec qtrle -pix_fmt yuv422p10 """ & destinationfilepathbis & ".mov"""
+                Dim encoded As Boolean = False
                 Try
                     boxencode.Text = "Fichier en cours : " & filename
                     objProcess.StartInfo.Arguments = dim2
@@ -323,6 +327,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(filenamecleanpath)
                         errfilepath.Add(filepath)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
                 Catch
                     My.Computer.FileSystem.DeleteDirectory(tempfolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -330,7 +336,7 @@ Partial Public Class Form1
                     fencode.Text -= 1
                 End Try
 
-                If Not Form7.FTP = Nothing And cancelled = False Then
+                If Not Form7.FTP = Nothing And cancelled = False And encoded Then
                     uploadfile = filenamecleanpath
                     Me.destinationpath = destinationpath
                     upload()

@@ -177,6 +177,7 @@ Partial Public Class Form1
             objraw.StartInfo.FileName = "exiv2\exiv2.exe"
             objraw.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             objraw.StartInfo.CreateNoWindow = True
+            Dim encoded As Boolean = False
             If exportjpg = True Then
                 Try
                     boxencode.Text = "Fichier en cours : " & fullnamewithext
@@ -211,6 +212,7 @@ Partial Public Class Form1
                     Else
                         My.Computer.FileSystem.RenameFile(createdfile, filenamewithoutext & ".jpg")
                     End If
+                    encoded = True
 
 
 
@@ -222,7 +224,7 @@ Partial Public Class Form1
             End If
 
             'Send to FTP now!!!
-            If Not Form7.FTP = Nothing And cancelled = False Then
+            If Not Form7.FTP = Nothing And cancelled = False And encoded Then
                 uploadfile = destinationfile
                 destinationpath = destination
                 Call upload()
@@ -295,6 +297,7 @@ Partial Public Class Form1
                     exportaudio = 0
                 End If
             End If
+            Dim encoded As Boolean = False
             If exportaudio = 1 Then
                 'Conversion du fichier en WAV pour analyse avec EBU FMPEG
                 Dim translation As String = destination & "\" & tempname & "\Loudness"
@@ -371,6 +374,8 @@ Partial Public Class Form1
                         My.Computer.FileSystem.DeleteFile(destinationfile)
                         failedfile.Add(item)
                         fencode.Text -= 1
+                    Else
+                        encoded = True
                     End If
 
                 Catch
@@ -382,7 +387,7 @@ Partial Public Class Form1
 
                 fencode.Text += 1
                 'Send to FTP now!!!
-                If Not Form7.FTP = Nothing And cancelled = False Then
+                If Not Form7.FTP = Nothing And cancelled = False And encoded Then
                     uploadfile = destinationfile
                     destinationpath = destination
 
@@ -491,6 +496,7 @@ Partial Public Class Form1
                 exportaudio = 0
             End If
         End If
+        Dim encoded As Boolean = False
         If exportaudio = 1 Then
             ' Streams are copied without re-encoding, so every input must share the same codec
             ' settings for the join to play correctly.
@@ -517,6 +523,7 @@ Partial Public Class Form1
                 Else
                     ' On success the count shows how many clips were joined.
                     fencode.Text = treated.Count
+                    encoded = True
                 End If
 
             Catch
@@ -526,7 +533,7 @@ Partial Public Class Form1
             End Try
 
             'Send to FTP now!!!
-            If Not Form7.FTP = Nothing And cancelled = False Then
+            If Not Form7.FTP = Nothing And cancelled = False And encoded Then
                 uploadfile = outputfile
                 destinationpath = destination
                 Call upload()
