@@ -10,15 +10,22 @@ Public Class DiscTests
         If withDisc Then FileIO.FileSystem.CopyDirectory(Environment.GetEnvironmentVariable("STANDIN_DISC"), "D:")
     End Sub
 
-    ' Acts as the user, on its own thread, on a form that a job shows from its worker thread (the
-    ' first open T, once visible).
+    ' Acts as the user, on its own thread, on a form that a job shows (the first open T, once
+    ' visible). A timer looks for it: it also ticks while a dialog that the job shows through the
+    ' window's thread waits.
     Private Shared Sub Answer(Of T As Form)(title As String, user As Action(Of T))
-        Dim found As T = Nothing
-        Ui.WaitFor(Function()
-                       found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.IsHandleCreated AndAlso (title Is Nothing OrElse f.Text = title))
-                       Return found IsNot Nothing
-                   End Function)
-        found.Invoke(Sub() user(found))
+        Dim answered = False
+        Dim clock As New Timer With {.Interval = 100}
+        AddHandler clock.Tick, Sub()
+                                   Dim found = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.IsHandleCreated AndAlso (title Is Nothing OrElse f.Text = title))
+                                   If found Is Nothing Then Return
+                                   clock.Stop()
+                                   found.Invoke(Sub() user(found))
+                                   answered = True
+                               End Sub
+        clock.Start()
+        Ui.WaitFor(Function() answered)
+        clock.Dispose()
     End Sub
 
     <Fact>

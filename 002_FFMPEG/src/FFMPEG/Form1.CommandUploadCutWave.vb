@@ -139,7 +139,7 @@ Partial Public Class Form1
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
-                        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog1.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             ' ".enc" is always appended, even if the chosen name already ends with
                             ' it.
@@ -396,7 +396,7 @@ Partial Public Class Form1
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
-                        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog1.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             Dim filepath As String = SaveFileDialog1.FileName + ".enc"
 
@@ -573,7 +573,7 @@ Partial Public Class Form1
                         SaveFileDialog1.Title = "Sauvegarde fichier"
                         SaveFileDialog1.Filter = "Tous les fichiers|*.*"
 
-                        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog1.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             Dim filepath As String = SaveFileDialog1.FileName + ".enc"
 

@@ -127,7 +127,7 @@ Partial Public Class Form1
                         save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
-                        If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() save.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
                             Dim savefilename As String = save.FileName & ".enc"
                             Dim objStreamWriter As New StreamWriter(savefilename)
                             If inpoint <> Nothing Then
@@ -292,7 +292,7 @@ Partial Public Class Form1
                         save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
-                        If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() save.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
                             Dim savefilename As String = save.FileName & ".enc"
                             Dim objStreamWriter As New StreamWriter(savefilename)
                             If inpoint <> Nothing Then
@@ -436,7 +436,7 @@ Partial Public Class Form1
                         save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
-                        If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() save.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
                             Dim savefilename As String = save.FileName & ".enc"
                             Dim objStreamWriter As New StreamWriter(savefilename)
                             If inpoint <> Nothing Then

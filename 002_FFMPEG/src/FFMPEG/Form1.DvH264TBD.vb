@@ -139,7 +139,7 @@ Partial Public Class Form1
                         selectcodepath.InitialDirectory = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop)
                         selectcodepath.Title = "Sauvegarde fichier"
                         selectcodepath.Filter = "Tous les fichiers|*.*"
-                        If selectcodepath.ShowDialog = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() selectcodepath.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             Dim writecode As String = selectcodepath.FileName & ".enc"
                             Dim filewrite As New StreamWriter(writecode)
                             If Not inpoint = Nothing Then
@@ -299,7 +299,7 @@ Partial Public Class Form1
                         selectcodepath.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         selectcodepath.Title = "Sauvegarde fichier"
                         selectcodepath.Filter = "Tous les fichiers|*.*"
-                        If selectcodepath.ShowDialog = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() selectcodepath.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             Dim writecode As String = selectcodepath.FileName & ".enc"
                             Dim filewrite As New StreamWriter(writecode)
                             If Not inpoint = Nothing Then

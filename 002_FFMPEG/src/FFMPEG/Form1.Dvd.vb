@@ -254,7 +254,7 @@ Partial Public Class Form1
                     sfd.Title = "Sauvegarde fichier"
                     sfd.Filter = "Tous les fichiers|*.*"
 
-                    If sfd.ShowDialog = DialogResult.OK Then
+                    If CType(Me.Invoke(New Func(Of DialogResult)(Function() sfd.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                         Dim destination As String = sfd.FileName
                         ' The chosen file name becomes the target folder name; True overwrites
@@ -277,7 +277,7 @@ Partial Public Class Form1
                 sfd.Title = "Sauvegarde fichier"
                 sfd.Filter = "Tous les fichiers|*.*"
                 Dim destination As String
-                If sfd.ShowDialog = DialogResult.OK Then
+                If CType(Me.Invoke(New Func(Of DialogResult)(Function() sfd.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                     destination = sfd.FileName
 

@@ -308,7 +308,7 @@ Partial Public Class Form1
                         SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
-                        If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog.ShowDialog(Me))), DialogResult) = System.Windows.Forms.DialogResult.OK Then
 
                             Dim strFile As String
                             ' ".enc" is always appended, so "preset" becomes "preset.enc" and

@@ -131,7 +131,7 @@ Partial Public Class Form1
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
-                        If savefile.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() savefile.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             ' ".enc" is always appended. "cmd" becomes "cmd.enc" and "cmd.txt"
                             ' becomes "cmd.txt.enc".
@@ -353,7 +353,7 @@ Partial Public Class Form1
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
-                        If savefile.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() savefile.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             filecodename = savefile.FileName + ".enc"
 
@@ -542,7 +542,7 @@ Partial Public Class Form1
                         savefile.Title = "Sauvegarde fichier"
                         savefile.Filter = "Tous les fichiers|*.*"
 
-                        If savefile.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() savefile.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
 
                             filecodename = savefile.FileName + ".enc"
 

@@ -174,7 +174,7 @@ Partial Public Class Form1
                         SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
-                        If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog.ShowDialog(Me))), DialogResult) = System.Windows.Forms.DialogResult.OK Then
                             ' ".enc" is added to the chosen name, so "job" becomes "job.enc".
                             Dim Sauvefile As String = SaveFileDialog.FileName + ".enc"
                             Dim sw As New System.IO.StreamWriter(Sauvefile)
@@ -361,7 +361,7 @@ Partial Public Class Form1
                         SaveFileDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         SaveFileDialog.Title = "Sauvegarde fichier"
                         SaveFileDialog.Filter = "Tous les fichiers|*.*"
-                        If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog.ShowDialog(Me))), DialogResult) = System.Windows.Forms.DialogResult.OK Then
                             Dim Sauvefile As String = SaveFileDialog.FileName + ".enc"
                             Dim sw As New System.IO.StreamWriter(Sauvefile)
                             If Not Form1.inpoint = Nothing Then

@@ -82,7 +82,7 @@ Partial Public Class Form1
                         sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
-                        If (sfd.ShowDialog() = DialogResult.OK) Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() sfd.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             ' ".enc" is always appended, even when the chosen name already has an
                             ' extension.
                             Dim fichiersave As String = sfd.FileName & ".enc"
@@ -270,7 +270,7 @@ Partial Public Class Form1
                         sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
-                        If (sfd.ShowDialog() = DialogResult.OK) Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() sfd.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             Dim fichiersave As String = sfd.FileName & ".enc"
                             Dim sw As New StreamWriter(fichiersave)
                             If inpoint <> vbNullString Then
@@ -424,7 +424,7 @@ Partial Public Class Form1
                         sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         sfd.Title = "Sauvegarde fichier"
                         sfd.Filter = "Tous les fichiers|*.*"
-                        If (sfd.ShowDialog() = DialogResult.OK) Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() sfd.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             Dim fichiersave As String = sfd.FileName & ".enc"
                             Dim sw As New StreamWriter(fichiersave)
                             If inpoint <> vbNullString Then

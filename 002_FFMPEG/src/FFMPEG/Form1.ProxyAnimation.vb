@@ -103,7 +103,7 @@ Partial Public Class Form1
                         save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
-                        If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() save.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
                             ' ".enc" is always appended to the chosen name, e.g. "preset" becomes
                             ' "preset.enc".
                             Dim savecodepath As String = save.FileName & ".enc"
@@ -293,7 +293,7 @@ Partial Public Class Form1
                         save.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                         save.Title = "Sauvegarde fichier"
                         save.Filter = "Tous les fichiers|*.*"
-                        If save.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() save.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
                             Dim savecodepath As String = save.FileName & ".enc"
                             Dim file As New System.IO.StreamWriter(savecodepath)
                             If inpoint <> Nothing Then

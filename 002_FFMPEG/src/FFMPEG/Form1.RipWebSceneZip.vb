@@ -49,7 +49,7 @@ Partial Public Class Form1
 
             Dim finaloutput As String
 
-            If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+            If CType(Me.Invoke(New Func(Of DialogResult)(Function() dlg.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
 
                 ' ".mp4" is always appended, so typing "film.mp4" yields "film.mp4.mp4".
                 finaloutput = dlg.FileName & ".mp4"
@@ -527,7 +527,7 @@ Partial Public Class Form1
         Dim zip As String
         Dim destination As String
 
-        If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If CType(Me.Invoke(New Func(Of DialogResult)(Function() dlg.ShowDialog(Me))), DialogResult) = Windows.Forms.DialogResult.OK Then
 
             ' This relative path resolves against the current working directory.
             objzip.StartInfo.FileName = "zip\zip.exe"

@@ -92,7 +92,7 @@ Partial Public Class Form1
                         SaveFileDialog1.Title = ("Sauvegarde fichier")
                         SaveFileDialog1.Filter = ("Tous les fichiers|*.*")
 
-                        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+                        If CType(Me.Invoke(New Func(Of DialogResult)(Function() SaveFileDialog1.ShowDialog(Me))), DialogResult) = DialogResult.OK Then
                             ' .txt is always appended, so a name typed as result.txt is saved as
                             ' result.txt.txt.
                             Dim filePath As String = SaveFileDialog1.FileName & ".txt"
