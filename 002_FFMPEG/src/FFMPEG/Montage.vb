@@ -101,6 +101,7 @@ Public Class Montage
                 Form1.ComboBox1.Enabled = True
                 Form1.demarrer.Enabled = True
                 Me.Close()
+                Exit Sub
             End If
             Dim i As Integer
             For Each Fichier As String In Form1.ListBox1.Items
@@ -125,6 +126,15 @@ Public Class Montage
             UpdateSeq()
         End If
     End Sub
+    ''' <summary>
+    ''' A copy of the picture, so that its file is not held open and can be deleted.
+    ''' </summary>
+    Private Function LoadThumb(ByVal file As String) As Image
+        Using img As Image = Image.FromFile(file)
+            Return New Bitmap(img)
+        End Using
+    End Function
+
     Private Sub Montage_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If Visible Then BeginInvoke(New MethodInvoker(AddressOf Form1.Hide))
     End Sub
@@ -138,7 +148,7 @@ Public Class Montage
             args = " -threads 8 -i " & Chr(34) & files & Chr(34) & " -q:v 1 -s 177x100 -r 1 -an -y " & Chr(34) & workflow & "\Thumbnails\" & Path.GetFileNameWithoutExtension(files) & ".jpg" & Chr(34)
             Form1.objProcess.StartInfo.Arguments = args
             Form1.start()
-            Loading.Value += 1
+            Loading.Invoke(New MethodInvoker(Sub() Loading.Value += 1))
         Next
     End Sub
     Private Sub Generate_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Generate.RunWorkerCompleted
@@ -155,6 +165,7 @@ Public Class Montage
         Dim i As Integer
         Try
             Thumbnails.Clear()
+            imageListLargeThumbs.Images.Clear()
             imageListLargeThumbs.ImageSize = New Size(SetSize.Value * 2, SetSize.Value * 2 / 1.77)
             Thumbnails.LargeImageList = imageListLargeThumbs
             Dim files() As String = Directory.GetFiles(workflow & "\Thumbnails\")
@@ -164,7 +175,7 @@ Public Class Montage
                         ' Exit For adds one item per thumbnail file. Index i keeps each item
                         ' aligned with the image added on the next line.
                         Thumbnails.Items.Add(New ListViewItem(New String() {Path.GetFileName(Folder)}, i))
-                        imageListLargeThumbs.Images.Add(Path.GetFileName(file), Image.FromFile(file))
+                        imageListLargeThumbs.Images.Add(Path.GetFileName(file), LoadThumb(file))
                         i += 1
                         Exit For
                     End If
@@ -200,9 +211,9 @@ Public Class Montage
                 For Each file In Seqfiles
                     Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(file)}, i))
                     If file.Contains("_coupe_") Then
-                        imageListLargeThumbs2.Images.Add(Path.GetFileName(file), Image.FromFile(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(file) & ".jpg"))
+                        imageListLargeThumbs2.Images.Add(Path.GetFileName(file), LoadThumb(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(file) & ".jpg"))
                     Else
-                        imageListLargeThumbs2.Images.Add(Path.GetFileName(file), Image.FromFile(file.Replace(Path.GetExtension(file), ".jpg")))
+                        imageListLargeThumbs2.Images.Add(Path.GetFileName(file), LoadThumb(file.Replace(Path.GetExtension(file), ".jpg")))
                     End If
                     i += 1
                 Next
@@ -269,12 +280,9 @@ Public Class Montage
                 Dim OK As Boolean = True
                 For Each fichier In Seqfiles
                     For Each blacklist In Seqfilesblacklist
-                        ' The suffix appended to the full name lands after its extension, so
-                        ' GetFileNameWithoutExtension returns the plain base name. For example,
-                        ' "clip.mp4" & "_coupe_3" gives "clip.mp4_coupe_3", which reduces to
-                        ' "clip". An entry whose base name matches one already placed in the new
-                        ' list therefore keeps its old path.
-                        If Path.GetFileNameWithoutExtension(blacklist) = Path.GetFileNameWithoutExtension(fichier & "_coupe_" & Render) Then
+                        ' "clip.mp4" gives "clip_coupe_3": once one entry of a clip has been
+                        ' swapped for the new cut, the others keep their old path.
+                        If Path.GetFileNameWithoutExtension(blacklist) = Path.GetFileNameWithoutExtension(fichier) & "_coupe_" & Render Then
                             OK = False
                         End If
                     Next
@@ -304,7 +312,7 @@ Public Class Montage
                 Dim i As Integer
                 For Each file In Seqfiles
                     Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(file)}, i))
-                    imageListLargeThumbs2.Images.Add(Path.GetFileName(file), Image.FromFile(file.Replace(Path.GetExtension(file), ".jpg")))
+                    imageListLargeThumbs2.Images.Add(Path.GetFileName(file), LoadThumb(file.Replace(Path.GetExtension(file), ".jpg")))
                     i += 1
                 Next
                 Sequence.LargeImageList = imageListLargeThumbs2
@@ -490,7 +498,7 @@ Public Class Montage
         End If
         ' Renders the whole sequence, regardless of the Timeline position, into Export.mov in the
         ' work folder.
-        Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat " & Suppression & "-i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -vcodec qtrle -pix_fmt yuv422p10 " & Chr(34) & workflow & "\Export.mov" & Chr(34)
+        Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat " & Suppression & "-i " & Chr(34) & workflow & "\Sequence.txt" & Chr(34) & ResolutionAudio & " -vcodec qtrle -pix_fmt yuv422p10 -y " & Chr(34) & workflow & "\Export.mov" & Chr(34)
         Form1.Show()
         Form1.ProgressBar2.Show()
         MsgBox(Form1.objProcess.StartInfo.Arguments)
@@ -541,10 +549,9 @@ Public Class Montage
                 sw.WriteLine("Source : " & Fichier)
             Else
                 ' Audio sources are paired by position with Musiques entries. The i-th audio file
-                ' in ListBox1 is compared with the i-th Musiques item, so Musiques must hold at
-                ' least as many entries as there are audio sources. When the names differ, the
-                ' path of the trimmed render is written instead.
-                If Musiques.Items.Item(i) = Path.GetFileName(Fichier) Then
+                ' in ListBox1 is compared with the i-th Musiques item; one with no entry is written
+                ' as it is. When the names differ, the path of the trimmed render is written instead.
+                If i >= Musiques.Items.Count OrElse Musiques.Items.Item(i) = Path.GetFileName(Fichier) Then
                     sw.WriteLine("Source : " & Fichier)
                 Else
                     sw.WriteLine("Source : " & workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(Musiques.Items.Item(i)) & Path.GetExtension(Fichier))
@@ -604,7 +611,7 @@ Public Class Montage
             Next
             Sequence.Items.Add(New ListViewItem(New String() {Path.GetFileName(file)}, i))
             ' Each entry's picture is the ".jpg" beside its saved path.
-            imageListLargeThumbs2.Images.Add(Path.GetFileName(file), Image.FromFile(file.Replace(Path.GetExtension(file), ".jpg")))
+            imageListLargeThumbs2.Images.Add(Path.GetFileName(file), LoadThumb(file.Replace(Path.GetExtension(file), ".jpg")))
             i += 1
         Next
         For Each Fichier In Audiofiles
@@ -733,7 +740,7 @@ Public Class Montage
                 Dim OK As Boolean = True
                 For Each fichier In Audiofiles
                     For Each blacklist In Audioblacklist
-                        If Path.GetFileNameWithoutExtension(blacklist) = Path.GetFileNameWithoutExtension(fichier & "_coupe_" & Render) Then
+                        If Path.GetFileNameWithoutExtension(blacklist) = Path.GetFileNameWithoutExtension(fichier) & "_coupe_" & Render Then
                             OK = False
                         End If
                     Next
