@@ -89,8 +89,8 @@ Partial Public Class Form1
         cancel.Enabled = True
 
         Dim sortie As String
-        ' In Storyboard mode stderr is read to the end of the stream. Other modes stop as soon as
-        ' the process has exited, so lines still buffered at that moment are not reported.
+        ' stderr is read to the end of the stream, so the lines still buffered when the process
+        ' exits are reported too.
         If ComboBox1.Text = "StoryBoard" Then
             Do
                 Dim StreamReader As System.IO.StreamReader = objProcess.StandardError
@@ -104,7 +104,7 @@ Partial Public Class Form1
                 sortie = StreamReader.ReadLine
                 ffmpeg.Text = sortie
                 progress.ReportProgress(0, sortie)
-            Loop Until objProcess.HasExited
+            Loop Until sortie Is Nothing
         End If
         objProcess.WaitForExit()
         cancel.Enabled = False
