@@ -238,6 +238,7 @@ namespace download
 
         void client_ProgressChanged(object sender, DownloadProgressChangedEventArgs e)
         {
+            if (e.TotalBytesToReceive <= 0) return;
             totalprogress.Maximum = checked((int)e.TotalBytesToReceive);
             totalprogress.Value = checked((int)e.BytesReceived);
         }
@@ -258,8 +259,10 @@ namespace download
                 WebClient fullFile = new WebClient();
                 Stream WebFile = fullFile.OpenRead(url);
                 ServerSideFileSize = Convert.ToInt64(fullFile.ResponseHeaders["Content-Length"]);
+                WebFile.Close();
+                fullFile.Dispose();
 
-                if (ClientSideFileSize != ServerSideFileSize)
+                if (ServerSideFileSize > 0 && ClientSideFileSize != ServerSideFileSize)
                 {
                     My.MyProject.Computer.FileSystem.DeleteFile("Drivers\\" + urlfile);
                     totalprogress.Value = 0;
