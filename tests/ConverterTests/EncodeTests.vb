@@ -21,4 +21,17 @@ Public Class EncodeTests
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub
 
+    ' A folder of the user's named temp beside the sources is neither used nor deleted.
+    <Fact>
+    Public Sub TheUsersTempFolderIsKept()
+        Dim folder = Media.NewFolder()
+        Dim notes = Path.Combine(folder, "temp", "notes.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(notes))
+        File.WriteAllText(notes, "notes")
+        Encode("MP3", Media.Tone(folder, "one.wav"))
+        Assert.Equal("mp3", Media.Probe(Path.Combine(folder, "one.mp3"), "stream=codec_name", "a:0"))
+        Assert.Equal("notes", File.ReadAllText(notes))
+        Assert.Equal({"temp"}, Directory.GetDirectories(folder).Select(Function(d) Path.GetFileName(d)))
+    End Sub
+
 End Class
