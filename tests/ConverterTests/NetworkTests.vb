@@ -10,13 +10,7 @@ Public Class NetworkTests
         Dim form = Ui.MainForm()
         Dim file = Media.Tone(Media.NewFolder(), "upload-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".wav")
         Dim address = "notice-" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@example.org"
-        form.cserver.PerformClick()
-        Dim settings = My.MyProject.Forms.Form7
-        settings.adresse.Text = "127.0.0.1"
-        settings.utilisateur.Text = "user"
-        settings.motdepasse.Text = "password"
-        settings.mail.Text = address
-        settings.OK.PerformClick()
+        UploadServer(form, address)
         Try
             form.ListBox1.Items.Add(file)
             form.ListBox1.SelectedIndex = 0
@@ -31,6 +25,41 @@ Public Class NetworkTests
             FFMPEG.Form7.FTP = Nothing
             FFMPEG.Form7.FTPmail = Nothing
         End Try
+    End Sub
+
+    ' An encode that fails leaves the older output of the same name in place; that is not uploaded.
+    <Fact>
+    Public Sub FailedEncodeUploadsNothing()
+        Dim form = Ui.MainForm()
+        Dim folder = Media.NewFolder()
+        Dim name = "stale-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim source = Path.Combine(folder, name & ".wav")
+        IO.File.WriteAllText(source, "not a sound")
+        IO.File.WriteAllText(Path.Combine(folder, name & ".mp3"), "older output")
+        UploadServer(form, "")
+        Try
+            Ui.Answers.Enqueue(DialogResult.Yes)
+            form.ListBox1.Items.Add(source)
+            form.ComboBox1.Text = "MP3"
+            form.demarrer.PerformClick()
+            Ui.WaitFor(Function() form.demarrer.Enabled)
+            Assert.False(IO.File.Exists(Path.Combine(Net, "upload", name & ".mp3")))
+            Assert.Contains(Ui.Messages, Function(m) m.Contains(source))
+        Finally
+            FFMPEG.Form7.FTP = Nothing
+            FFMPEG.Form7.FTPmail = Nothing
+        End Try
+    End Sub
+
+    ' The user's upload server of stubs/net, set in Form7, with the mail address for its notice.
+    Private Shared Sub UploadServer(form As FFMPEG.Form1, mail As String)
+        form.cserver.PerformClick()
+        Dim settings = My.MyProject.Forms.Form7
+        settings.adresse.Text = "127.0.0.1"
+        settings.utilisateur.Text = "user"
+        settings.motdepasse.Text = "password"
+        settings.mail.Text = mail
+        settings.OK.PerformClick()
     End Sub
 
     <Fact>
@@ -52,6 +81,22 @@ Public Class NetworkTests
         Finally
             IO.File.Move(newer, served)
             IO.File.Delete(downloaded)
+        End Try
+    End Sub
+
+    ' 10.0 is newer than 9.2, though "100" sorts before "92" as text.
+    <Fact>
+    Public Sub UpdateCheckOffersVersion10()
+        Dim served = Path.Combine(Net, "site", "ShutterEncoder", "Shutter Encoder (Version 9.2).exe")
+        Dim newer = Path.Combine(Net, "site", "ShutterEncoder", "Shutter Encoder (Version 10.0).exe")
+        IO.File.Move(served, newer)
+        Try
+            Ui.Answers.Enqueue(DialogResult.No)
+            Ui.MainForm()
+            Ui.WaitFor(Function() Ui.Messages.Any())
+            Assert.StartsWith("Une nouvelle mise à jour est disponible: ", Ui.Messages(0))
+        Finally
+            IO.File.Move(newer, served)
         End Try
     End Sub
 
