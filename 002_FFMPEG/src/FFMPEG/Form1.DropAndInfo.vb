@@ -524,8 +524,8 @@ Partial Public Class Form1
                 Else
                     PixDiff = varras(0) / 2.39
                 End If
-                cropwidth = PixDiff
-                cropheight = varras(0).Replace(" ", "")
+                cropheight = PixDiff
+                cropwidth = varras(0).Replace(" ", "")
                 Dim croppy As String
                 croppy = varreso(0) - PixDiff
                 croppixels = Int(croppy / 2)

@@ -132,11 +132,11 @@ Partial Public Class Form1
             ' burned-in timecode it joins the drawtext chain, where crop is placed before
             ' deinterlace.
             If Form2.croped <> Nothing And Form2.timecode1 = Nothing And Form2.timecode2 = Nothing And Form2.timecode3 = Nothing And Form2.timecode4 = Nothing And entrelace = 1 Then
-                crop = ",crop=" + cropheight + ":" + cropwidth + ":0:" + croppixels
+                crop = ",crop=" + cropwidth + ":" + cropheight + ":0:" + croppixels
             ElseIf Form2.croped <> Nothing And Form2.timecode1 = Nothing And Form2.timecode2 = Nothing And Form2.timecode3 = Nothing And Form2.timecode4 = Nothing And entrelace = 0 Then
-                crop = " -vf crop=" + cropheight + ":" + cropwidth + ":0:" + croppixels
+                crop = " -vf crop=" + cropwidth + ":" + cropheight + ":0:" + croppixels
             ElseIf Form2.croped <> Nothing And Form2.timecode1 <> Nothing And Form2.timecode2 <> Nothing And Form2.timecode3 <> Nothing And Form2.timecode4 <> Nothing Then
-                crop = ", crop=" + cropheight + ":" + cropwidth + ":0:" + croppixels
+                crop = ", crop=" + cropwidth + ":" + cropheight + ":0:" + croppixels
             Else
                 crop = Nothing
             End If

@@ -149,11 +149,11 @@ Partial Public Class Form1
                 ' The crop prefix depends on what comes before it. It takes a comma after " -vf
                 ' yadif", opens its own -vf when there is no other filter, and takes a comma
                 ' inside the drawtext chain when timecode is burned.
-                tcpos = ",crop=" & cropheight & ":" & cropwidth & ":0:" & croppixels
+                tcpos = ",crop=" & cropwidth & ":" & cropheight & ":0:" & croppixels
             ElseIf Form2.croped <> Nothing And Form2.timecode1 = Nothing And Form2.timecode2 = Nothing And Form2.timecode3 = Nothing And Form2.timecode4 = Nothing And entrelace = 0 Then
-                tcpos = " -vf crop=" & cropheight & ":" & cropwidth & ":0:" & croppixels
+                tcpos = " -vf crop=" & cropwidth & ":" & cropheight & ":0:" & croppixels
             ElseIf Form2.croped <> Nothing And Form2.timecode1 <> Nothing And Form2.timecode2 <> Nothing And Form2.timecode3 <> Nothing And Form2.timecode4 <> Nothing Then
-                tcpos = ", crop=" & cropheight & ":" & cropwidth & ":0:" & croppixels
+                tcpos = ", crop=" & cropwidth & ":" & cropheight & ":0:" & croppixels
             Else
                 tcpos = Nothing
             End If

@@ -267,7 +267,7 @@ Partial Public Class Form1
         If Not Form2.croped = vbNullString Or Not Form2.widescreen = vbNullString Then
             ' For ffmpeg crop, the third and fourth values are the x and y offsets, so x is always
             ' 0 and croppixels sets y.
-            crop = " -vf crop=" & cropheight & ":" & cropwidth & ":0:" & croppixels
+            crop = " -vf crop=" & cropwidth & ":" & cropheight & ":0:" & croppixels
         Else
             crop = vbNullString
         End If

@@ -593,7 +593,7 @@ Public Class Form2
             Form1.data()
             ' The x offset is fixed at 0, so only the last value shifts the crop. The values are
             ' read from Form1 after data() runs with this file as input.
-            croptowrite = " -vf crop=" + Form1.cropheight + ":" + Form1.cropwidth + ":0:" + Form1.croppixels
+            croptowrite = " -vf crop=" + Form1.cropwidth + ":" + Form1.cropheight + ":0:" + Form1.croppixels
         Else
             croptowrite = Nothing
         End If

@@ -619,7 +619,7 @@ Public Class Form2
                 carree = "-i " & Chr(34) & file & Chr(34)
                 Form1.objdata.StartInfo.Arguments = carree
                 Form1.data()
-                crops = " -vf crop=" + Form1.cropheight + ":" + Form1.cropwidth + ":0:" + Form1.croppixels
+                crops = " -vf crop=" + Form1.cropwidth + ":" + Form1.cropheight + ":0:" + Form1.croppixels
             Else
                 crops = Nothing
             End If
