@@ -186,6 +186,31 @@ Public Class EditTests
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Export non compressé terminé"))
     End Sub
 
+    ' An unsaved montage exported, then its renders deleted at the close: the export is kept.
+    <Fact>
+    Public Sub MontageExportOutlivesTheDeletedRenders()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.Add(Media.Clip(folder, "a.mov", 1))
+        form.ComboBox1.Text = "Montage"
+        Answer(folder)
+        form.demarrer.PerformClick()
+        Dim edit = My.MyProject.Forms.Montage
+        Ui.WaitFor(Function() edit.liste.Visible)
+        edit.Thumbnails.Items(0).Selected = True
+        Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        For Each reply In {DialogResult.OK, DialogResult.OK, DialogResult.Yes} ' the command, the end, the deletion
+            Ui.Answers.Enqueue(reply)
+        Next
+        edit.Export.PerformClick()
+        Dim work = folder & "\Montage"
+        Assert.Contains(Ui.Messages, Function(m) m.Contains("Voulez vous supprimer les fichiers de rendu"))
+        Assert.False(Directory.Exists(work & "\Rendus"))
+        Assert.Equal({work & "\Export.mov"}, form.ListBox1.Items.Cast(Of String)())
+        Assert.True(File.Exists(work & "\Export.mov"))
+    End Sub
+
     ' Cancel at Montage's work-folder prompt: no montage window, the main window back for a job.
     <Fact>
     Public Sub MontageCancelledAtItsFolderLeavesTheMainWindow()

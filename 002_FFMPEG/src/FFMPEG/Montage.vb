@@ -51,9 +51,15 @@ Public Class Montage
             Dim suppression As String = MessageBox.Show("Voulez vous supprimer les fichiers de rendu ?", "Montage", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If suppression = vbYes Then
                 Try
-                    ' Deletes the whole work folder, including thumbnails and renders. Any error
-                    ' is ignored so closing the form is never blocked.
-                    My.Computer.FileSystem.DeleteDirectory(workflow, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    ' Deletes the thumbnails and renders, and the whole work folder unless it holds
+                    ' the export that Form1's list now points to. Any error is ignored so closing
+                    ' the form is never blocked.
+                    If File.Exists(workflow & "\Export.mov") Then
+                        My.Computer.FileSystem.DeleteDirectory(workflow & "\Thumbnails", Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
+                        My.Computer.FileSystem.DeleteDirectory(workflow & "\Rendus", Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    Else
+                        My.Computer.FileSystem.DeleteDirectory(workflow, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    End If
                 Catch
                 End Try
             End If

@@ -29,14 +29,19 @@ Public Class Montage
     End Function
 
     Private Sub Montage_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Without Projet.enc the user may delete the whole working folder; with it, a save is
-        ' offered instead. Form1.cancelled is set when the folder choice is dismissed, and then
-        ' neither question is asked.
+        ' Without Projet.enc the user may delete the working folder, but for an export; with it,
+        ' a save is offered instead. Form1.cancelled is set when the folder choice is dismissed,
+        ' and then neither question is asked.
         If System.IO.File.Exists(workflow & "\Projet.enc") = False And Form1.cancelled = False Then
             Dim result As String = MessageBox.Show("Voulez vous supprimer les fichiers de rendu ?", "Montage", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = vbYes Then
                 Try
-                    My.Computer.FileSystem.DeleteDirectory(workflow, FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    If System.IO.File.Exists(workflow & "\Export.mov") Then
+                        My.Computer.FileSystem.DeleteDirectory(workflow & "\Thumbnails", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                        My.Computer.FileSystem.DeleteDirectory(workflow & "\Rendus", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    Else
+                        My.Computer.FileSystem.DeleteDirectory(workflow, FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    End If
                 Catch
 
                 End Try
