@@ -117,6 +117,10 @@ Public Class EditTests
         Dim settled = Stopwatch.StartNew()
         Ui.WaitFor(Function() settled.Elapsed.TotalSeconds > 1)
         Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Veuillez recommencer"))
+        ' Every shot selected and deleted: the last one stays, and holds the whole time.
+        For Each row As ListViewItem In board.ListView1.Items : row.Selected = True : Next
+        Raise(board.ListView1, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+        Assert.Equal({"00:00:07:00 10 sec"}, Rows(board))
         board.Close()
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub

@@ -125,6 +125,8 @@ Public Class StoryBoardForm
                 While Me.ListView1.SelectedItems.Count > 0
                     Dim item As ListViewItem
                     For Each item In Me.ListView1.SelectedItems 'Go on every selected object
+                        ' The last shot stays, even when it is selected too.
+                        If ListView1.Items.Count = 1 Then Exit While
                         Dim n As Integer = item.Index 'Get the index of the selected object
                         ' Splitting "12.5 sec" on "s" leaves "12.5 " in the first part, which CDbl
                         ' reads as 12.5.
@@ -214,7 +216,10 @@ Public Class StoryBoardForm
                         ' The thumbnail file is numbered one below the image key: the third shot
                         ' has key "3" and reads "2.bmp". The Delete handler and the open handlers
                         ' use the same offset.
-                        ImageList1.Images.Add(i, Image.FromFile(Form1.thumbnails + "\" + CStr(i - 1) + ".bmp"))
+                        ' A copy is listed, so that the file is not held open and can be deleted.
+                        Using img As Image = Image.FromFile(Form1.thumbnails + "\" + CStr(i - 1) + ".bmp")
+                            ImageList1.Images.Add(i, New Bitmap(img))
+                        End Using
                         Dim item() As String = {"", i, timecode, ""}
                         Dim l As New ListViewItem(item)
                         l.ImageKey = i
