@@ -76,6 +76,27 @@ Public Class EditTests
         Assert.InRange(Val(Media.Probe(Path.Combine(folder, "clip.wav"), "format=duration")), 2, 2.1)
     End Sub
 
+    ' An in point past 10 s, saved with Ctrl+S: the preset holds the cut's options, and the in
+    ' point on its own line.
+    <Fact>
+    Public Sub CutPresetHoldsTheInPointOnItsOwnLine()
+        Dim folder = Media.NewFolder()
+        Dim form = Ui.MainForm()
+        Dim points = OpenPoints(form, Media.Clip(folder, "clip.mp4", 12))
+        Try
+            points.manuel.Checked = True
+            points.dsec.Text = "11"
+            points.Button1.PerformClick()
+            form.ListBox1.Focus()
+            Answer(Path.Combine(folder, "cut"))
+            Media.Run("xdotool", "key --window " & form.Handle.ToString() & " ctrl+s")
+            Ui.WaitFor(Function() File.Exists(Path.Combine(folder, "cut.enc")) AndAlso form.demarrer.Enabled)
+            Assert.Equal("ffmpeg -ss 00:00:10.000 -acodec copy -vcodec copy " & vbCrLf & " -ss 00:00:01.000" & vbCrLf & ".mp4", File.ReadAllText(Path.Combine(folder, "cut.enc")))
+        Finally
+            My.MyProject.Forms.Form2.inandout.Checked = False
+        End Try
+    End Sub
+
     ' Cut chosen as the function with no points yet: the settings' in/out option opens Form3 on
     ' the first file of the list.
     Private Shared Function OpenPoints(form As FFMPEG.Form1, clip As String) As Shutter.Form3

@@ -402,7 +402,7 @@ Partial Public Class Form1
 
                             Dim objWriter As New System.IO.StreamWriter(filepath)
 
-                            objWriter.Write("ffmpeg" + startoption.Replace(" -threads 8 -" & "i ", "").Replace("""" & item & """", "").Replace("""" & sortiecut1 & Path.GetExtension(item) & """", "") & vbNewLine & inpoint & vbNewLine & Path.GetExtension(item))
+                            objWriter.Write("ffmpeg" + startoption.Replace(" -threads 8" & inpoint & " -" & "i ", "").Replace("""" & item & """", "").Replace("""" & sortiecut1 & Path.GetExtension(item) & """", "") & vbNewLine & inpoint & vbNewLine & Path.GetExtension(item))
 
                             objWriter.Close()
                         Else
