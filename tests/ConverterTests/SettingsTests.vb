@@ -46,6 +46,23 @@ Public Class SettingsTests
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub
 
+    ' The 2.39 crop on a clip that also holds a cover picture: the size is read from the clip.
+    <Fact>
+    Public Sub H264CropsAClipThatHoldsACoverPicture()
+        Dim folder = Media.NewFolder()
+        Dim clip = Path.Combine(folder, "cover.mp4")
+        Media.Run("ffmpeg", "-v error -f lavfi -i testsrc=duration=1:size=320x240 -f lavfi -i color=red:size=64x64 -map 0 -map 1 -frames:v:1 1 -c:v:1 png -disposition:v:1 attached_pic -pix_fmt:v:0 yuv420p """ & clip & """")
+        Dim settings = Panel("H.264 (paramétrable)", clip)
+        settings.crop.Checked = True
+        Enter(settings.vpixels, "320x134", settings.bpixels)
+        Enter(settings.vdebit, "500", settings.Button3)
+        Enter(settings.vaudio, "96", settings.Button5)
+        Start()
+        Dim output = Path.Combine(folder, "cover_H.264.mp4")
+        Assert.Equal("320", Media.Probe(output, "stream=width", "v:0"))
+        Assert.Equal("134", Media.Probe(output, "stream=height", "v:0"))
+    End Sub
+
     <Fact>
     Public Sub H265TakesSizeSoundAndFrameRateFromThePanel()
         Dim folder = Media.NewFolder()

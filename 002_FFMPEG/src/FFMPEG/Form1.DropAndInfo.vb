@@ -485,7 +485,7 @@ Partial Public Class Form1
             If texte = Nothing Then
                 Return 0
             End If
-            If texte.Contains("Video:") Then 'Video info
+            If texte.Contains("Video:") And compte = 0 Then 'Video info of the first video stream
 
                 test = texte
                 test = test.Substring(test.IndexOf("Video:"))
@@ -493,9 +493,9 @@ Partial Public Class Form1
                 'pixel croping info
 
                 varlong = test.Split(Chr(44))
-                ' compte is a field that is never reset here and starts at 0, so the first comma
-                ' field tested is index 1; the scan stops at the first field holding an "x", such
-                ' as " 1920x1080 [SAR 1:1 DAR 16:9]".
+                ' compte starts at 0, so the first comma field tested is index 1; the scan stops
+                ' at the first field holding an "x", such as " 1920x1080 [SAR 1:1 DAR 16:9]". A
+                ' later video stream, such as a cover picture, is not read.
                 Do
                     compte = compte + 1
                 Loop Until varlong(compte).Contains("x") 'Define Resolution
