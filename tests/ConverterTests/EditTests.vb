@@ -146,6 +146,30 @@ Public Class EditTests
         Assert.False(Directory.Exists(Path.Combine(folder, "temp")))
     End Sub
 
+    ' Eleven shots of a second, red and blue in turn, saved twice in one folder: the thumbnails
+    ' keep the shots' order past the ninth, and the second save replaces those of the first.
+    <Fact>
+    Public Sub StoryBoardSavesElevenShotsInOrderTwice()
+        Dim folder = Media.NewFolder()
+        Dim shots = Path.Combine(folder, "eleven.mp4")
+        Dim colours = Enumerable.Range(0, 11).Select(Function(n) If(n Mod 2 = 0, "R", "B")).ToArray()
+        Media.Run("ffmpeg", "-v error" & String.Concat(colours.Select(Function(c) " -f lavfi -i color=" & If(c = "R", "red", "blue") & ":d=1:s=320x180:r=25")) & " -filter_complex concat=n=11:v=1:a=0 -pix_fmt yuv420p """ & shots & """")
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.Add(shots)
+        form.ComboBox1.Text = "StoryBoard"
+        form.demarrer.PerformClick()
+        Dim board = My.MyProject.Forms.StoryBoardForm
+        Ui.WaitFor(Function() board.save.Enabled AndAlso Shutter.StoryBoardForm.ended)
+        Assert.Equal(11, board.ListView1.Items.Count)
+        Dim saved = Path.Combine(folder, "plans")
+        For save = 1 To 2
+            Answer(saved)
+            board.save.PerformClick()
+        Next
+        Assert.Equal(colours, Enumerable.Range(1, 11).Select(Function(n) Colour(Drawing.Image.FromFile(Path.Combine(saved, "Vignettes", n & ".bmp")))))
+    End Sub
+
     Private Shared Function Rows(board As Shutter.StoryBoardForm) As String()
         Return board.ListView1.Items.Cast(Of ListViewItem)().Select(Function(r) r.SubItems(2).Text & " " & r.SubItems(3).Text).ToArray()
     End Function

@@ -235,10 +235,10 @@ Public Class StoryBoardForm
                             Dim tc1() As String = ListView1.Items(i - 2).SubItems(2).Text.Split(":"c)
                             Dim tc2() As String = ListView1.Items(i - 1).SubItems(2).Text.Split(":"c)
 
-                            ' Only the minute and second fields of the two timecodes are used. For
+                            ' The hour, minute and second fields of the two timecodes are used. For
                             ' example, "00:01:05" minus "00:00:50" gives 65 - 50 = 15, which is
                             ' written on the earlier row as "15 sec".
-                            Dim tc3 As String = CStr((CDbl(tc2(1)) * 60 + CDbl(tc2(2)) - (CDbl(tc1(1)) * 60 + CDbl(tc1(2)))))
+                            Dim tc3 As String = CStr((CDbl(tc2(0)) * 3600 + CDbl(tc2(1)) * 60 + CDbl(tc2(2)) - (CDbl(tc1(0)) * 3600 + CDbl(tc1(1)) * 60 + CDbl(tc1(2)))))
                             ListView1.Items(i - 2).SubItems(3).Text = tc3 + " sec"
                         End If
                         Try
@@ -258,7 +258,7 @@ Public Class StoryBoardForm
                         Dim tc5 = StoryBoardForm.duration.Split(":"c)
                         Dim tc6 = tc5(2).Split("."c)
                         StoryBoardForm.duration = CStr(CDbl(tc5(0)) * 3600 + CDbl(tc5(1)) * 60 + CDbl(tc6(0)))
-                        ListView1.Items(ListView1.Items.Count - 1).SubItems(3).Text = CStr(CDbl(StoryBoardForm.duration) - (CDbl(tc4(1)) * 60 + CDbl(tc4(2)))) + " sec"
+                        ListView1.Items(ListView1.Items.Count - 1).SubItems(3).Text = CStr(CDbl(StoryBoardForm.duration) - (CDbl(tc4(0)) * 3600 + CDbl(tc4(1)) * 60 + CDbl(tc4(2)))) + " sec"
                         wait.Text = "Edition possible via " + Chr(34) + "suppr." + Chr(34)
                         wait.Visible = True
                         ' The duration string has just been overwritten with plain seconds.
@@ -441,13 +441,16 @@ Public Class StoryBoardForm
 
             Dim objDI As New IO.DirectoryInfo(Form1.thumbnails)
             Dim files As IO.FileInfo() = objDI.GetFiles()
+            ' In shot order: "10.bmp" comes after "9.bmp".
+            Array.Sort(files, Function(x, y) CInt(IO.Path.GetFileNameWithoutExtension(x.Name)).CompareTo(CInt(IO.Path.GetFileNameWithoutExtension(y.Name))))
             Dim ob As IO.FileInfo
             Dim SNS As Integer = 0
             For Each ob In files
                 SNS = SNS + 1
-                ' Thumbnails are copied into "Vignettes" and renumbered from 1. Gaps left by
-                ' deleted shots close up, so the numbers no longer match the "N°" column.
-                My.Computer.FileSystem.CopyFile(ob.FullName, SaveFileDialog1.FileName + "\Vignettes\" + CStr(SNS) + ".bmp") 'Save files
+                ' Thumbnails are copied into "Vignettes" and renumbered from 1, replacing those of
+                ' an earlier save. Gaps left by deleted shots close up, so the numbers no longer
+                ' match the "N°" column.
+                My.Computer.FileSystem.CopyFile(ob.FullName, SaveFileDialog1.FileName + "\Vignettes\" + CStr(SNS) + ".bmp", True) 'Save files
 
             Next
             fs.Close()
