@@ -235,7 +235,8 @@ Public Class EditTests
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Export non compressé terminé"))
     End Sub
 
-    ' An unsaved montage exported, then its renders deleted at the close: the export is kept.
+    ' An unsaved montage exported with the music turned back on (no sound ticked, then unticked)
+    ' and no music in the list, then its renders deleted at the close: the export is kept.
     <Fact>
     Public Sub MontageExportOutlivesTheDeletedRenders()
         Dim folder = Media.NewFolder()
@@ -249,6 +250,8 @@ Public Class EditTests
         Ui.WaitFor(Function() edit.liste.Visible)
         edit.Thumbnails.Items(0).Selected = True
         Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        edit.NoSound.Checked = True
+        edit.NoSound.Checked = False
         For Each reply In {DialogResult.OK, DialogResult.OK, DialogResult.Yes} ' the command, the end, the deletion
             Ui.Answers.Enqueue(reply)
         Next
@@ -258,6 +261,48 @@ Public Class EditTests
         Assert.False(Directory.Exists(work & "\Rendus"))
         Assert.Equal({work & "\Export.mov"}, form.ListBox1.Items.Cast(Of String)())
         Assert.True(File.Exists(work & "\Export.mov"))
+    End Sub
+
+    ' Cuts in the montage (a length typed in the points window): a clip cut twice, its first cut
+    ' deleted, then cut again, keeps both later cuts; a cut music entry leaves the list as it was.
+    <Fact>
+    Public Sub MontageCutsKeepEveryRenderAndTheMusicList()
+        Dim folder = Media.NewFolder()
+        Dim clip = Path.Combine(folder, "a.mov") ' no B-frames, so a stream copy from 0 s keeps the picture
+        Media.Run("ffmpeg", "-v error -f lavfi -i testsrc=duration=3:size=320x240:rate=25 -bf 0 -pix_fmt yuv420p """ & clip & """")
+        Dim form = Ui.MainForm()
+        form.CheckBox2.Checked = False
+        form.ListBox1.Items.AddRange({clip, Media.Tone(folder, "m1.wav", 3), Media.Tone(folder, "m2.wav", 3)})
+        form.ComboBox1.Text = "Montage"
+        Answer(folder)
+        form.demarrer.PerformClick()
+        Dim edit = My.MyProject.Forms.Montage
+        Ui.WaitFor(Function() edit.liste.Visible)
+        For Each name In {"a.mov", "a.mov", "m1.wav"}
+            edit.Thumbnails.SelectedItems.Clear()
+            edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
+            Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        Next
+        Dim cut = Sub(entry As Integer)
+                      trims.Enqueue("01")
+                      edit.Sequence.SelectedItems.Clear()
+                      edit.Sequence.Items(entry).Selected = True
+                      Raise(edit.Sequence, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                  End Sub
+        cut(0)
+        cut(1)
+        edit.Sequence.SelectedItems.Clear()
+        edit.Sequence.Items(0).Selected = True
+        Raise(edit.Sequence, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+        edit.Thumbnails.SelectedItems.Clear()
+        edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "a.mov").Selected = True
+        Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        cut(1)
+        Assert.Equal({"a_coupe_2.mov", "a_coupe_3.mov"}, edit.Sequence.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        trims.Enqueue("02")
+        edit.Musiques.SelectedIndex = 0
+        Raise(edit.Musiques, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        Assert.Equal({"m1_coupe_4.wav"}, edit.Musiques.Items.Cast(Of String)())
     End Sub
 
     ' Cancel at Montage's work-folder prompt: no montage window, the main window back for a job.
@@ -284,9 +329,11 @@ Public Class EditTests
         target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
     End Sub
 
-    ' The next file or folder dialog is answered with this path and its OK button, as a user would.
+    ' The next file or folder dialog is answered with this path and its OK button, as a user would;
+    ' the next points window is given a length of this many seconds in manual mode, then OK.
     Private Shared WithEvents answerer As Timer
     Private Shared ReadOnly answers As New Queue(Of String)
+    Private Shared ReadOnly trims As New Queue(Of String)
 
     Private Shared Sub Answer(path As String)
         If answerer Is Nothing Then answerer = New Timer With {.Interval = 100} : answerer.Start()
@@ -294,6 +341,12 @@ Public Class EditTests
     End Sub
 
     Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        Dim points = Application.OpenForms.OfType(Of Shutter.Form3)().FirstOrDefault(Function(f) f.Visible)
+        If points IsNot Nothing AndAlso trims.Count > 0 Then
+            points.manuel.Checked = True
+            points.total3.Text = trims.Dequeue()
+            points.Button1.PerformClick()
+        End If
         Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible)
         If box Is Nothing OrElse answers.Count = 0 Then Return
         Dim dialog = Field(box, "owner")

@@ -267,7 +267,8 @@ Public Class Montage
             ' A trim is done only when Form3 left at least one start or length field set;
             ' otherwise the sequence is left unchanged.
             If Form3.start1 <> Nothing Or Form3.start2 <> Nothing Or Form3.start3 <> Nothing Or Form3.start4 <> Nothing Or Form3.length1 <> Nothing Or Form3.length2 <> Nothing Or Form3.length3 <> Nothing Or Form3.length4 <> Nothing Then
-                Render = Render + 1
+                ' A number whose render is still on disk is skipped, so no render is overwritten.
+                Do : Render = Render + 1 : Loop While File.Exists(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead))
                 ' Stream copy with no re-encoding into "Rendus\<base>_coupe_<Render><ext>". The
                 ' next command makes its thumbnail next to it.
                 Form1.objProcess.StartInfo.Arguments = " -threads 8" & Form1.inpoint & " -i " & Chr(34) & ToRead & Chr(34) & Form3.start & Form1.outpoint & " -acodec copy -vcodec copy -y " & Chr(34) & workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead) & Chr(34)
@@ -396,7 +397,7 @@ Public Class Montage
                 End If
             End If
         Next
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             Dim sw2 As New StreamWriter(workflow & "\Audio.txt")
             For Each Fichier As String In Musiques.Items
                 If Fichier.Contains("_coupe_") Then
@@ -419,9 +420,9 @@ Public Class Montage
         Else
             Suppression = Nothing
         End If
-        If Audio.Checked = True Then
-            ' The joined music in Rendus\Audio.wav is the second input. The maps take stream 0 of
-            ' the sequence and stream 0 of the music.
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
+            ' With music in the list, the joined music in Rendus\Audio.wav is the second input. The
+            ' maps take stream 0 of the sequence and stream 0 of the music.
             ResolutionAudio = " -i " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
             Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat -i " & Chr(34) & workflow & "\Audio.txt" & Chr(34) & " -acodec copy -c copy -y " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34)
             Form1.start()
@@ -436,7 +437,7 @@ Public Class Montage
         ' only afterwards.
         PlayFilm.WaitForExit()
         My.Computer.FileSystem.DeleteFile(workflow & "\Sequence.txt")
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             My.Computer.FileSystem.DeleteFile(workflow & "\Audio.txt")
             My.Computer.FileSystem.DeleteFile(workflow & "\Rendus\Audio.wav")
         End If
@@ -472,7 +473,7 @@ Public Class Montage
             End If
         Next
         sw.Close()
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             Dim sw2 As New StreamWriter(workflow & "\Audio.txt")
             For Each Fichier As String In Musiques.Items
                 If Fichier.Contains("_coupe_") Then
@@ -495,7 +496,7 @@ Public Class Montage
         Else
             Suppression = Nothing
         End If
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             ResolutionAudio = " -i " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
             Form1.objProcess.StartInfo.Arguments = " -threads 8 -f concat -i " & Chr(34) & workflow & "\Audio.txt" & Chr(34) & " -acodec copy -c copy -y " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34)
             Form1.start()
@@ -513,7 +514,7 @@ Public Class Montage
         Form1.ProgressBar2.Hide()
         Form1.boxencode.Text = "Aucun fichier en cours d'encodage"
         My.Computer.FileSystem.DeleteFile(workflow & "\Sequence.txt")
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             My.Computer.FileSystem.DeleteFile(workflow & "\Audio.txt")
             My.Computer.FileSystem.DeleteFile(workflow & "\Rendus\Audio.wav")
         End If
@@ -732,7 +733,7 @@ Public Class Montage
             Form3.reset.PerformClick()
             Form1.inoutfunction()
             If Form3.start1 <> Nothing Or Form3.start2 <> Nothing Or Form3.start3 <> Nothing Or Form3.start4 <> Nothing Or Form3.length1 <> Nothing Or Form3.length2 <> Nothing Or Form3.length3 <> Nothing Or Form3.length4 <> Nothing Then
-                Render = Render + 1
+                Do : Render = Render + 1 : Loop While File.Exists(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead))
                 ' Cuts only the audio stream, dropping any video, into
                 ' "Rendus\<base>_coupe_<Render><ext>".
                 Form1.objProcess.StartInfo.Arguments = " -threads 8" & Form1.inpoint & " -i " & Chr(34) & ToRead & Chr(34) & Form3.start & Form1.outpoint & " -acodec copy -vn -y " & Chr(34) & workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead) & Chr(34)
@@ -744,7 +745,7 @@ Public Class Montage
                 End If
                 Dim Audioblacklist As New List(Of String)
                 Dim OK As Boolean = True
-                For Each fichier In Audiofiles
+                For Each fichier In Musiques.Items
                     For Each blacklist In Audioblacklist
                         If Path.GetFileNameWithoutExtension(blacklist) = Path.GetFileNameWithoutExtension(fichier) & "_coupe_" & Render Then
                             OK = False

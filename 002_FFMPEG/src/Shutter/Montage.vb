@@ -315,10 +315,11 @@ Public Class Montage
             If Form3.start1 <> Nothing Or Form3.start2 <> Nothing Or Form3.start3 <> Nothing Or Form3.start4 <> Nothing Or Form3.length1 <> Nothing Or Form3.length2 <> Nothing Or Form3.length3 <> Nothing Or Form3.length4 <> Nothing Then
 
                 ' Render is one counter shared by video and audio cuts, and it goes down when a
-                ' cut is deleted. Its value forms the output name: trimming clip.mp4 at Render 3
-                ' gives Rendus\clip_coupe_3.mp4 and clip_coupe_3.jpg. Trimming that cut again at
-                ' Render 4 gives clip_coupe_3_coupe_4.mp4.
-                Render += 1
+                ' cut is deleted; a number whose render is still on disk is skipped. Its value
+                ' forms the output name: trimming clip.mp4 at Render 3 gives
+                ' Rendus\clip_coupe_3.mp4 and clip_coupe_3.jpg. Trimming that cut again at Render 4
+                ' gives clip_coupe_3_coupe_4.mp4.
+                Do : Render += 1 : Loop While File.Exists(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead))
                 ' Both codecs are copied, so the cut is written without re-encoding. Options
                 ' placed before -i apply to the input and those after it to the output, so inpoint
                 ' and outpoint must stay on their sides.
@@ -469,7 +470,7 @@ Public Class Montage
                 End If
             End If
         Next
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             Dim audioseq As New StreamWriter(workflow & "\Audio.txt")
             For Each music As String In Musiques.Items
                 If music.Contains("_coupe_") Then
@@ -498,7 +499,7 @@ Public Class Montage
 
         Dim audio2 As String
 
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             ' Takes the first stream of the joined sequence and the first stream of the second
             ' input.
             audio2 = " -i " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
@@ -520,7 +521,7 @@ Public Class Montage
         ' The lists and joined audio are removed after playback, while the joined video stays in
         ' Rendus.
         My.Computer.FileSystem.DeleteFile(workflow & "\Sequence.txt")
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             My.Computer.FileSystem.DeleteFile(workflow & "\Audio.txt")
             My.Computer.FileSystem.DeleteFile(workflow & "\Rendus\Audio.wav")
         End If
@@ -566,7 +567,7 @@ Public Class Montage
         Next
         seqwriter.Close()
 
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             Dim audioseq As New StreamWriter(workflow & "\Audio.txt")
             For Each music As String In Musiques.Items
                 If music.Contains("_coupe_") Then
@@ -596,7 +597,7 @@ Public Class Montage
 
         Dim audio2 As String
 
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             audio2 = " -i " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34) & " -map 0:0 -map 1:0"
 
             Dim bef As String = " -threads 8" & " -f concat" & " -i " & Chr(34) & workflow & "\Audio.txt" & Chr(34) & " -acodec copy" & " -c copy" & " -y " & Chr(34) & workflow & "\Rendus\Audio.wav" & Chr(34)
@@ -618,7 +619,7 @@ Public Class Montage
         Form1.boxencode.Text = "Aucun fichier en cours d'encodage"
 
         My.Computer.FileSystem.DeleteFile(workflow & "\Sequence.txt")
-        If Audio.Checked = True Then
+        If Audio.Checked = True And Musiques.Items.Count > 0 Then
             My.Computer.FileSystem.DeleteFile(workflow & "\Audio.txt")
 
             My.Computer.FileSystem.DeleteFile(workflow & "\Rendus\Audio.wav")
@@ -884,7 +885,7 @@ Public Class Montage
 
             If Form3.start1 <> Nothing Or Form3.start2 <> Nothing Or Form3.start3 <> Nothing Or Form3.start4 <> Nothing Or Form3.length1 <> Nothing Or Form3.length2 <> Nothing Or Form3.length3 <> Nothing Or Form3.length4 <> Nothing Then
 
-                Render += 1
+                Do : Render += 1 : Loop While File.Exists(workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead))
 
                 Dim bef As String = " -threads 8" & Form1.inpoint & " -i " & Chr(34) & ToRead & Chr(34) & Form3.start & Form1.outpoint & " -acodec copy -vn -y" & " " & Chr(34) & workflow & "\Rendus\" & Path.GetFileNameWithoutExtension(ToRead) & "_coupe_" & Render & Path.GetExtension(ToRead) & Chr(34)
                 Form1.objProcess.StartInfo.Arguments = bef
@@ -905,7 +906,7 @@ Public Class Montage
 
                 ' Same rebuild as for the sequence: the trimmed entry is swapped for its new cut
                 ' in place.
-                For Each element1 As String In Audiofiles
+                For Each element1 As String In Musiques.Items
 
                     For Each element2 As String In ajout
 
