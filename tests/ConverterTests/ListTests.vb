@@ -30,6 +30,13 @@ Public Class ListTests
         Assert.Contains(four, Played(folder, Sub() Raise(form.ListBox1, "OnDoubleClick", EventArgs.Empty)))
         form.vider.PerformClick()
         Assert.Empty(form.ListBox1.Items)
+        ' With the loudness target as the filter (Normalisation Audio), a dropped folder gives the
+        ' files of its subfolders too.
+        form.ListBox1.Items.Add(one)
+        form.ComboBox1.Text = "Normalisation Audio"
+        Ui.WaitFor(Function() form.filter.Text = " à :")
+        Raise(form.ListBox1, "OnDragDrop", Drop(dropped))
+        Assert.Equal({one, two, three, four}, Items(form))
     End Sub
 
     <Fact>

@@ -63,6 +63,33 @@ Public Class SettingsTests
         Assert.Equal("134", Media.Probe(output, "stream=height", "v:0"))
     End Sub
 
+    ' A timecode burnt in while the program runs with a decimal point: its white figures are sized
+    ' from the picture's height (7.5 %), so they show on a plain red picture.
+    <Fact>
+    Public Sub H264BurnsATimecodeSizedToThePictureUnderADecimalPoint()
+        Dim folder = Media.NewFolder()
+        Dim clip = Path.Combine(folder, "red.mov")
+        Media.Run("ffmpeg", "-v error -f lavfi -i color=red:d=1:s=320x240 -pix_fmt yuv420p """ & clip & """")
+        Dim french = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Threading.Thread.CurrentThread.CurrentCulture
+            Dim settings = Panel("H.264 (paramétrable)", clip)
+            settings.tc.Checked = True
+            Enter(settings.tc1, "10", settings.Button8)
+            Enter(settings.vpixels, "320x240", settings.bpixels)
+            Enter(settings.vdebit, "500", settings.Button3)
+            Enter(settings.vaudio, "96", settings.Button5)
+            Start()
+            settings.tc.Checked = False ' the timecode is a shared field too
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = french
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
+        Dim brightest = Media.Run("ffprobe", "-v error -f lavfi -i ""movie=" & Path.Combine(folder, "red_H.264_TC.mp4") & ",signalstats"" -read_intervals %+#1 -show_entries frame_tags=lavfi.signalstats.YMAX -of csv=p=0")
+        Assert.InRange(Val(brightest), 200, 255)
+    End Sub
+
     <Fact>
     Public Sub H265TakesSizeSoundAndFrameRateFromThePanel()
         Dim folder = Media.NewFolder()

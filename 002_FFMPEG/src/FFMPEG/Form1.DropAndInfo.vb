@@ -266,7 +266,7 @@ Partial Public Class Form1
         Dim Folder As New IO.DirectoryInfo(dossier)
         For Each subFolder In Folder.GetDirectories
             For Each f In subFolder.GetFiles
-                If System.IO.Path.GetExtension(f.Name).ToLower = ComboBox2.Text Or ComboBox2.Text = "aucun" Or filter.Text = "Ext. :" Or filter.Text = "Format:" Then
+                If System.IO.Path.GetExtension(f.Name).ToLower = ComboBox2.Text Or ComboBox2.Text = "aucun" Or filter.Text = "Ext. :" Or filter.Text = "Format:" Or filter.Text = " à :" Then
                     ListBox1.Items.Add(f.FullName)
                 End If
             Next
@@ -506,7 +506,7 @@ Partial Public Class Form1
                 varreso = myreso.Split(Chr(91))
 
                 'Define Left and Right Pixels
-                mypixels = "0,075"
+                mypixels = 0.075
                 varpixels = varreso(0) * mypixels
                 tc = Int(varpixels)
 
