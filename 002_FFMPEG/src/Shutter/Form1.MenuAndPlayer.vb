@@ -405,8 +405,8 @@ Partial Public Class Form1
         Dim waveinfo() As String
         Dim aleatoire As Integer
         Dim audio As String
-        ' The worker reads and changes ListBox1 and Playing directly, so cross-thread checks are
-        ' turned off here.
+        ' The worker reads ListBox1 directly, so cross-thread checks are turned off here; changes
+        ' to ListBox1 and Playing go through Invoke.
         Control.CheckForIllegalCrossThreadCalls = False
 Boucle:
         If Random.Checked Then
@@ -423,11 +423,14 @@ Boucle:
         ' The fade out starts one second before that value, so 180 gives st=179. The fade in
         ' covers the first second.
         player.StartInfo.Arguments = "-i " & """" & ListBox1.Items(iplay) & """" & " -autoexit -nodisp -af " & """" & "afade=t=in:ss=0:d=1,afade=t=out:st=" & waveinfo(0) - 1 & ":d=1" & """"
-        ListBox1.ClearSelected()
-        ListBox1.SetSelected(iplay, True)
+        Dim sel As Integer = iplay
+        Me.Invoke(New MethodInvoker(Sub()
+                                        ListBox1.ClearSelected()
+                                        ListBox1.SetSelected(sel, True)
+                                    End Sub))
         player.StartInfo.RedirectStandardError = False
         player.Start()
-        Playing.Text = Path.GetFileName(ListBox1.Items(iplay))
+        Me.Invoke(New MethodInvoker(Sub() Playing.Text = Path.GetFileName(ListBox1.Items(sel))))
         player.WaitForExit()
         ' StopPlay = 1 makes the worker finish instead of moving to the next item.
         If StopPlay = 1 Then Exit Sub
