@@ -278,11 +278,12 @@ Public Class EditTests
         form.demarrer.PerformClick()
         Dim edit = My.MyProject.Forms.Montage
         Ui.WaitFor(Function() edit.liste.Visible)
-        For Each name In {"a.mov", "a.mov", "m1.wav"}
-            edit.Thumbnails.SelectedItems.Clear()
-            edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
-            Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
-        Next
+        Dim add = Sub(name As String)
+                      edit.Thumbnails.SelectedItems.Clear()
+                      edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
+                      Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                  End Sub
+        For Each name In {"a.mov", "a.mov", "m1.wav"} : add(name) : Next
         Dim cut = Sub(entry As Integer)
                       trims.Enqueue("01")
                       edit.Sequence.SelectedItems.Clear()
@@ -294,9 +295,7 @@ Public Class EditTests
         edit.Sequence.SelectedItems.Clear()
         edit.Sequence.Items(0).Selected = True
         Raise(edit.Sequence, "OnKeyDown", New KeyEventArgs(Keys.Delete))
-        edit.Thumbnails.SelectedItems.Clear()
-        edit.Thumbnails.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "a.mov").Selected = True
-        Raise(edit.Thumbnails, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        add("a.mov")
         cut(1)
         Assert.Equal({"a_coupe_2.mov", "a_coupe_3.mov"}, edit.Sequence.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         trims.Enqueue("02")
